@@ -1,0 +1,16 @@
+Public Class CkrUserConfig
+    Private m_Config As COMLIBRARY.ConfigSetting
+
+    Public Sub New()
+        ' The ConfigSetting is always constructed with an empty string argument.
+        m_Config = New COMLIBRARY.ConfigSetting(String.Empty)
+
+    End Sub
+
+
+#Region "Methods ver10"
+
+#End Region
+
+
+End Class

@@ -1,0 +1,9 @@
+Class DbInfoFileErrorException
+    Inherits Exception
+
+    Public Sub New(msg As String)
+        ' The message is shown when the exception is constructed, even if it is never thrown.
+        ElrezoMessage.ShowInfomation(msg)
+    End Sub
+
+End Class
