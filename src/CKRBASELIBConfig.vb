@@ -26,7 +26,7 @@ Public Class CKRBASELIBConfig
     '相対パス
     Public Sub WriteSettingXML()
         Try
-            Dim cs As New COMLIBRARY.ConfigSetting(CKRBASELIBConfig.STR_BASELIB_CONFIG_NAME)
+            Dim cs As New ElrezoConfigSetting(CKRBASELIBConfig.STR_BASELIB_CONFIG_NAME)
 
             '自動保存は設定時にせずに、後でSave
             cs.IsAlwaysSave = False
@@ -51,7 +51,7 @@ Public Class CKRBASELIBConfig
     '相対パス
     Public Sub GetBaseLibConfigValue()
         Try
-            Dim cs As New COMLIBRARY.ConfigSetting(CKRBASELIBConfig.STR_BASELIB_CONFIG_NAME)
+            Dim cs As New ElrezoConfigSetting(CKRBASELIBConfig.STR_BASELIB_CONFIG_NAME)
             Dim member As Reflection.FieldInfo
             Dim value As Object
             For Each member In Me.GetType().GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly)

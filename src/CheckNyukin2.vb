@@ -243,7 +243,7 @@ Public Class CheckNyukin2
             End With
 
         Catch ex As Exception
-            CkrMessage.ShowErrorMessage(ex, "")
+            ElrezoMessage.ShowErrorMessage(ex, "")
             Return False
 
         End Try
@@ -260,24 +260,24 @@ Public Class CheckNyukin2
         Dim strSql As String
         ' KF10 is read over the Kei connection and KF22 over the Com connection; moving a query to
         ' the other one changes which connection string answers it.
-        Using objDbCom As New DataConnection(CKRConnectionInfo.ConnectionStringCom)
-            Using objDbKei As New DataConnection(CKRConnectionInfo.ConnectionStringKei)
+        Using objDbCom As New DataConnection(ELREZOConnectionInfo.ConnectionStringCom)
+            Using objDbKei As New DataConnection(ELREZOConnectionInfo.ConnectionStringKei)
 
                 'SELECT 工事要素区分 FROM KF10 WHERE 内部科目コード=[DebitAccountCode]
                 strSql = String.Format("SELECT 工事要素区分 FROM KF10 WHERE 内部科目コード={0}", DebitAccountCode)
-                Dim YousoKbn1 As Integer = CkrFunc.CnvCInt(objDbKei.ExecuteScaler(strSql), 0)
+                Dim YousoKbn1 As Integer = ElrezoFunc.CnvCInt(objDbKei.ExecuteScaler(strSql), 0)
 
                 'SELECT 契約区分 FROM KF22 WHERE 工事コード=[DebitProjectCode]
                 strSql = String.Format("SELECT 契約区分 FROM KF22 WHERE 工事コード={0}", DebitProjectCode)
-                Dim KeiKbn1 As Integer = CkrFunc.CnvCInt(objDbCom.ExecuteScaler(strSql), 0)
+                Dim KeiKbn1 As Integer = ElrezoFunc.CnvCInt(objDbCom.ExecuteScaler(strSql), 0)
 
                 'SELECT 工事要素区分 FROM KF10 WHERE 内部科目コード=[CreditAccountCode]
                 strSql = String.Format("SELECT 工事要素区分 FROM KF10 WHERE 内部科目コード={0}", CreditAccountCode)
-                Dim YousoKbn2 As Integer = CkrFunc.CnvCInt(objDbKei.ExecuteScaler(strSql), 0)
+                Dim YousoKbn2 As Integer = ElrezoFunc.CnvCInt(objDbKei.ExecuteScaler(strSql), 0)
 
                 'SELECT 契約区分 FROM KF22 WHERE 工事コード=[CreditProjectCode]
                 strSql = String.Format("SELECT 契約区分 FROM KF22 WHERE 工事コード={0}", CreditProjectCode)
-                Dim KeiKbn2 As Integer = CkrFunc.CnvCInt(objDbCom.ExecuteScaler(strSql), 0)
+                Dim KeiKbn2 As Integer = ElrezoFunc.CnvCInt(objDbCom.ExecuteScaler(strSql), 0)
 
                 ' The debit side is tested first and returns, so when both sides qualify the debit
                 ' project and KariKata win.
@@ -321,8 +321,8 @@ Public Class CheckNyukin2
         Dim strSql As String
         Dim sb As New Text.StringBuilder
 
-        Using objDbCom As New DataConnection(CKRConnectionInfo.ConnectionStringCom)
-            Using objDbKei As New DataConnection(CKRConnectionInfo.ConnectionStringKei)
+        Using objDbCom As New DataConnection(ELREZOConnectionInfo.ConnectionStringCom)
+            Using objDbKei As New DataConnection(ELREZOConnectionInfo.ConnectionStringKei)
 
                 '前受金(工事要素区分:8)
                 Dim MaeUke As Integer = 8
@@ -341,7 +341,7 @@ Public Class CheckNyukin2
                 m_stcDsp.Kishu = 0
                 ' SUM without GROUP BY yields exactly one row, so this loop runs once.
                 For Each drw As DataRow In objDbKei.GetDataTable(strSql).Rows
-                    m_stcDsp.Kishu += CkrFunc.CnvCLng(drw("金額"), 0)
+                    m_stcDsp.Kishu += ElrezoFunc.CnvCLng(drw("金額"), 0)
                 Next
 
                 'KF25    入金残部門データ
@@ -358,7 +358,7 @@ Public Class CheckNyukin2
                 ' Every KF25 row of the project is added, so several rows for one project are
                 ' summed.
                 For Each drw As DataRow In objDbKei.GetDataTable(strSql).Rows
-                    m_stcDsp.Kishu2 += CkrFunc.CnvCLng(drw("前期末入金残"), 0)
+                    m_stcDsp.Kishu2 += ElrezoFunc.CnvCLng(drw("前期末入金残"), 0)
                 Next
 
                 '当月入金額
@@ -414,7 +414,7 @@ Public Class CheckNyukin2
         Dim sb As New Text.StringBuilder()
         Dim lngSum As Long = 0
 
-        Using objDBkei As New DataConnection(CKRConnectionInfo.ConnectionStringKei)
+        Using objDBkei As New DataConnection(ELREZOConnectionInfo.ConnectionStringKei)
 
             'KF71   未払金管理データ
             sb.AppendLine("SELECT")
@@ -444,7 +444,7 @@ Public Class CheckNyukin2
 
             For Each drw As DataRow In objDBkei.GetDataTable(strSql).Rows
                 ' KF71 amounts are subtracted; the KF72 amounts below are added.
-                lngSum -= CkrFunc.CnvCLng(drw("金額"), 0)
+                lngSum -= ElrezoFunc.CnvCLng(drw("金額"), 0)
             Next
 
             '未払科目の要素が「前受金」の計上データを集計
@@ -470,7 +470,7 @@ Public Class CheckNyukin2
                              8)
 
             For Each drw As DataRow In objDBkei.GetDataTable(strSql).Rows
-                lngSum += CkrFunc.CnvCLng(drw("金額"), 0)
+                lngSum += ElrezoFunc.CnvCLng(drw("金額"), 0)
             Next
 
             'KF76   売掛金入金予定日データ
@@ -499,7 +499,7 @@ Public Class CheckNyukin2
             For Each drw As DataRow In objDBkei.GetDataTable(strSql).Rows
                 ' Debit-side KF76 amounts are subtracted; the credit-side query below is the
                 ' mirror and is added.
-                lngSum -= CkrFunc.CnvCLng(drw("金額"), 0)
+                lngSum -= ElrezoFunc.CnvCLng(drw("金額"), 0)
             Next
 
             sb.Clear()
@@ -523,7 +523,7 @@ Public Class CheckNyukin2
                             60)
 
             For Each drw As DataRow In objDBkei.GetDataTable(strSql).Rows
-                lngSum += CkrFunc.CnvCLng(drw("金額"), 0)
+                lngSum += ElrezoFunc.CnvCLng(drw("金額"), 0)
             Next
 
         End Using
@@ -546,7 +546,7 @@ Public Class CheckNyukin2
         Dim sb As New Text.StringBuilder()
         Dim lngTmpSum As Long = 0
 
-        Using objDBkei As New DataConnection(CKRConnectionInfo.ConnectionStringKei)
+        Using objDBkei As New DataConnection(ELREZOConnectionInfo.ConnectionStringKei)
 
             '未払科目の要素が「売掛金」の計上データを集計
             'KF71   未払金管理データ
@@ -571,7 +571,7 @@ Public Class CheckNyukin2
                 46)
 
             For Each drw As DataRow In objDBkei.GetDataTable(strSql).Rows
-                lngTmpSum -= CkrFunc.CnvCLng(drw("金額"), 0)
+                lngTmpSum -= ElrezoFunc.CnvCLng(drw("金額"), 0)
             Next
 
             '売掛金勘定の科目要素が「売掛金」の場合
@@ -592,7 +592,7 @@ Public Class CheckNyukin2
                 9)
 
             For Each drw As DataRow In objDBkei.GetDataTable(strSql).Rows
-                lngTmpSum += CkrFunc.CnvCLng(drw("金額"), 0)
+                lngTmpSum += ElrezoFunc.CnvCLng(drw("金額"), 0)
             Next
 
             '売掛金勘定の科目要素が「売掛金」の場合
@@ -615,7 +615,7 @@ Public Class CheckNyukin2
                 60)
 
             For Each drw As DataRow In objDBkei.GetDataTable(strSql).Rows
-                lngTmpSum -= CkrFunc.CnvCLng(drw("金額"), 0)
+                lngTmpSum -= ElrezoFunc.CnvCLng(drw("金額"), 0)
             Next
 
             '売掛金勘定の科目要素が「売掛金」の場合
@@ -638,7 +638,7 @@ Public Class CheckNyukin2
                 60)
 
             For Each drw As DataRow In objDBkei.GetDataTable(strSql).Rows
-                lngTmpSum += CkrFunc.CnvCLng(drw("金額"), 0)
+                lngTmpSum += ElrezoFunc.CnvCLng(drw("金額"), 0)
             Next
 
         End Using

@@ -1,7 +1,7 @@
 Imports System.Text
 
 Public Class CkrBackup
-    Dim m_config As CkrConfig
+    Dim m_config As ElrezoConfig
 
     Private Const STR_BACKUP_EXTENTION As String = ".txt"
 
@@ -420,8 +420,8 @@ Public Class CkrBackup
     Sub New(ByVal backupMode As ENM_BACKUP_MODE)
         IsKanriDB = False
         Me.IsBackupMode = backupMode
-        Me.m_config = New CkrConfig("BackupSetting")
-        Me.m_conGenka = New COMLIBRARY.OleDbDataConnection(CKRConnectionInfo.ConnectionStringGenkaMdb)
+        Me.m_config = New ElrezoConfig("BackupSetting")
+        Me.m_conGenka = New COMLIBRARY.OleDbDataConnection(ELREZOConnectionInfo.ConnectionStringGenkaMdb)
 
         If Me.GetSelectCompany() = False Then
         Else
@@ -433,8 +433,8 @@ Public Class CkrBackup
         IsKanriDB = False
         Me.IsBackupMode = backupMode
         Me.KeiriNendo = p_KeiriNendo
-        Me.m_config = New CkrConfig("BackupSetting")
-        Me.m_conGenka = New COMLIBRARY.OleDbDataConnection(CKRConnectionInfo.ConnectionStringGenkaMdb)
+        Me.m_config = New ElrezoConfig("BackupSetting")
+        Me.m_conGenka = New COMLIBRARY.OleDbDataConnection(ELREZOConnectionInfo.ConnectionStringGenkaMdb)
 
         If Me.GetSelectCompany() = False Then
         Else
@@ -462,13 +462,13 @@ Public Class CkrBackup
             msg.AppendLine("処理を終了します。")
 
 
-            DALLAVIK.CkrMessage.ShowInfomation(msg.ToString())
+            DALLAVIK.ElrezoMessage.ShowInfomation(msg.ToString())
             Return False
         Else
             For Each row As DataRow In dt.Rows
                 '会社コード for set to property
-                Me.KaishaCd = DALLAVIK.CkrFunc.CnvCStr(row("会社コード"), "")
-                Me.NendoCd = DALLAVIK.CkrFunc.CnvCStr(row("年度コード"), "")
+                Me.KaishaCd = DALLAVIK.ElrezoFunc.CnvCStr(row("会社コード"), "")
+                Me.NendoCd = DALLAVIK.ElrezoFunc.CnvCStr(row("年度コード"), "")
             Next
             Return True
         End If
@@ -482,14 +482,14 @@ Public Class CkrBackup
             ' False and leaves KaishaNm unchanged.
             sql = String.Format("SELECT * FROM Dbf010 WHERE 会社コード = '{0}'", Replace(KaishaCd, "'", "''"))
 
-            Using con As New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringKnr)
+            Using con As New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringKnr)
                 Try
                     con.Open()
 
                     Using dr As Data.SqlClient.SqlDataReader = con.ExecuteReader(sql)
                         If dr.HasRows Then
                             While dr.Read()
-                                Me.KaishaNm = CkrFunc.CnvCStr(dr("会社名"), "")
+                                Me.KaishaNm = ElrezoFunc.CnvCStr(dr("会社名"), "")
                             End While
                             Return True
                         Else
@@ -511,25 +511,25 @@ Public Class CkrBackup
             Dim fullPath As String = System.IO.Path.GetFullPath(TextFilePath)
 
         Catch ex As ArgumentException
-            Call CkrMessage.ShowInfomation("ファイルパスに使用できない文字が含まれています。")
+            Call ElrezoMessage.ShowInfomation("ファイルパスに使用できない文字が含まれています。")
             Return False
         Catch ex As Security.SecurityException
-            Call CkrMessage.ShowInfomation("指定されたパスにアクセスできません。")
+            Call ElrezoMessage.ShowInfomation("指定されたパスにアクセスできません。")
             Return False
         Catch ex As NotSupportedException
-            Call CkrMessage.ShowInfomation("ファイルパスが正しくありません。")
+            Call ElrezoMessage.ShowInfomation("ファイルパスが正しくありません。")
             Return False
         Catch ex As IO.PathTooLongException
-            Call CkrMessage.ShowInfomation("指定されたファイルパスが長すぎます。")
+            Call ElrezoMessage.ShowInfomation("指定されたファイルパスが長すぎます。")
             Return False
         End Try
 
         ' The extension is compared case-insensitively, so ".TXT" is accepted.
         If IO.Path.GetExtension(TextFilePath.ToUpper()).Equals(STR_BACKUP_EXTENTION.ToUpper()) = False Then
-            Call CkrMessage.ShowInfomation("拡張子が異なります。")
+            Call ElrezoMessage.ShowInfomation("拡張子が異なります。")
             Return False
         ElseIf IO.Directory.Exists(System.IO.Path.GetDirectoryName(TextFilePath)) = False Then
-            Call CkrMessage.ShowInfomation("指定された保存先が存在しません。")
+            Call ElrezoMessage.ShowInfomation("指定された保存先が存在しません。")
             Return False
         End If
         Return True
@@ -546,7 +546,7 @@ Public Class CkrBackup
 
             '指定されたファイルが存在しない
             If System.IO.File.Exists(TextFilePath) = False Then
-                Call CkrMessage.ShowInfomation("指定されたファイルが存在しません。")
+                Call ElrezoMessage.ShowInfomation("指定されたファイルが存在しません。")
                 Return Nothing
             End If
 
@@ -575,7 +575,7 @@ Public Class CkrBackup
                                      ' added, so the list holds just what the device contains.
                                      KeyName = String.Format("{0}DB", System.Enum.GetName(GetType(ENM_DB_KIND), dbKind).ToUpper())
                                      Me.GetPrivateProfileString("DBFILE", KeyName, Buffer)
-                                     bkDbFile.KeyFileNo = DALLAVIK.CkrFunc.CnvCInt(Buffer.ToString(), 0)
+                                     bkDbFile.KeyFileNo = DALLAVIK.ElrezoFunc.CnvCInt(Buffer.ToString(), 0)
 
                                      KeyName = String.Format("{0}DBSIZE", System.Enum.GetName(GetType(ENM_DB_KIND), dbKind).ToUpper())
                                      Me.GetPrivateProfileString("DBFILE", KeyName, Buffer)
@@ -599,7 +599,7 @@ Public Class CkrBackup
             Return m_dbInfo
 
         Catch ex As DbInfoFileErrorException
-            Call CkrMessage.ShowErrorMessage(ex, "")
+            Call ElrezoMessage.ShowErrorMessage(ex, "")
             Return Nothing
         End Try
     End Function
@@ -660,7 +660,7 @@ Public Class CkrBackup
                 OrElse Me.IsBackupKEIRI2
         If IsBackupAny = False Then
             'バックアップ対象なし
-            Call CkrMessage.ShowInfomation("処理対象のデータベースが選択されていません。")
+            Call ElrezoMessage.ShowInfomation("処理対象のデータベースが選択されていません。")
             Return False
         End If
 
@@ -671,7 +671,7 @@ Public Class CkrBackup
         '場所とファイル名を確定する
         '指定されたファイルは存在する
         If System.IO.File.Exists(TextFilePath) Then
-            If CkrMessage.IsShowMessageYesNo("既存のファイルが存在します。上書きしますか？", False) = False Then
+            If ElrezoMessage.IsShowMessageYesNo("既存のファイルが存在します。上書きしますか？", False) = False Then
                 Return False
             Else
                 Try
@@ -681,15 +681,15 @@ Public Class CkrBackup
                     System.IO.File.Delete(Me.TextFilePath)
                     System.IO.File.Delete(Me.FilePath)
                 Catch ex As UnauthorizedAccessException
-                    Call CkrMessage.ShowInfomation("指定されたファイルへのアクセスが拒否されました。")
+                    Call ElrezoMessage.ShowInfomation("指定されたファイルへのアクセスが拒否されました。")
                     Return False
                 Catch ex As Exception
-                    Call CkrMessage.ShowErrorMessage(ex, "")
+                    Call ElrezoMessage.ShowErrorMessage(ex, "")
                     Return False
                 End Try
             End If
         Else
-            If DALLAVIK.CkrMessage.IsShowMessageYesNo("データの退避を行います。よろしいですか？", False) = False Then
+            If DALLAVIK.ElrezoMessage.IsShowMessageYesNo("データの退避を行います。よろしいですか？", False) = False Then
                 Return False
             End If
         End If
@@ -697,9 +697,9 @@ Public Class CkrBackup
         ' The management database is reached through the Knr connection and all others through
         ' Mst. Backup and Restore both use this connection.
         If Me.IsKanriDB Then
-            m_connection = New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringKnr)
+            m_connection = New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringKnr)
         Else
-            m_connection = New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringMst)
+            m_connection = New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringMst)
         End If
 
         ' Kimatsu makes two device files in turn. The first holds Cmn, Jk and Kr, with Ky recorded
@@ -823,7 +823,7 @@ Public Class CkrBackup
         Select Case IsBackupMode
             ' Only these modes report success here; the other modes leave it to the caller.
             Case ENM_BACKUP_MODE.Keiri, ENM_BACKUP_MODE.Dayly, ENM_BACKUP_MODE.Kyuyo
-                DALLAVIK.CkrMessage.ShowInfomation("バックアップファイルを作成しました。")
+                DALLAVIK.ElrezoMessage.ShowInfomation("バックアップファイルを作成しました。")
             Case Else
 
         End Select
@@ -842,7 +842,7 @@ Public Class CkrBackup
 
         If IsBackupAny = False Then
             'バックアップ対象なし
-            Call CkrMessage.ShowInfomation("処理対象のデータベースが選択されていません。")
+            Call ElrezoMessage.ShowInfomation("処理対象のデータベースが選択されていません。")
             Return False
         End If
 
@@ -855,20 +855,20 @@ Public Class CkrBackup
         '場所とファイル名を確定する
         '指定されたファイルが存在しない
         If System.IO.File.Exists(TextFilePath) = False Then
-            Call CkrMessage.ShowInfomation("指定されたファイルが存在しません。")
+            Call ElrezoMessage.ShowInfomation("指定されたファイルが存在しません。")
             Return False
         End If
 
         '書き込みを行う
-        If DALLAVIK.CkrMessage.IsShowMessageYesNo("データの復元を行います。よろしいですか？", False) = False Then
+        If DALLAVIK.ElrezoMessage.IsShowMessageYesNo("データの復元を行います。よろしいですか？", False) = False Then
             Return False
         End If
 
 
         If Me.IsKanriDB Then
-            m_connection = New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringKnr)
+            m_connection = New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringKnr)
         Else
-            m_connection = New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringMst)
+            m_connection = New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringMst)
         End If
 
         '既存のデバイスがあれば削除
@@ -901,7 +901,7 @@ Public Class CkrBackup
 
 
         '正常終了
-        Call CkrMessage.ShowInfomation("処理が完了しました。")
+        Call ElrezoMessage.ShowInfomation("処理が完了しました。")
 
         Return rtn
 
@@ -929,7 +929,7 @@ Public Class CkrBackup
             Me.m_connection.ExecuteNonQuery(sql)
 
         Catch ex As Exception
-            Call DALLAVIK.CkrMessage.ShowErrorMessage(ex, "")
+            Call DALLAVIK.ElrezoMessage.ShowErrorMessage(ex, "")
             Return False
         End Try
 
@@ -1002,7 +1002,7 @@ Public Class CkrBackup
             Me.m_connection.ExecuteNonQuery(backCommand.ToString())
 
         Catch ex As Exception
-            Call DALLAVIK.CkrMessage.ShowErrorMessage(ex, "")
+            Call DALLAVIK.ElrezoMessage.ShowErrorMessage(ex, "")
             Return False
         End Try
 
@@ -1020,7 +1020,7 @@ Public Class CkrBackup
 
             Me.m_connection.ExecuteNonQuery(sql)
         Catch ex As Exception
-            Call DALLAVIK.CkrMessage.ShowErrorMessage(ex, "")
+            Call DALLAVIK.ElrezoMessage.ShowErrorMessage(ex, "")
             Return False
         End Try
         Return True
@@ -1038,12 +1038,12 @@ Public Class CkrBackup
             If ex.HResult = INT_SQL_DROPERROR Then
 
             Else
-                Call DALLAVIK.CkrMessage.ShowErrorMessage(ex, "")
+                Call DALLAVIK.ElrezoMessage.ShowErrorMessage(ex, "")
                 Return False
 
             End If
         Catch ex As Exception
-            Call DALLAVIK.CkrMessage.ShowErrorMessage(ex, "")
+            Call DALLAVIK.ElrezoMessage.ShowErrorMessage(ex, "")
             Return False
         End Try
         Return True
@@ -1051,7 +1051,7 @@ Public Class CkrBackup
 
     ''' <summary>バックアップファイルにバックアップしたSQLServerのバージョン情報を書き込む</summary>
     Private Function WriteBkDbInfoHeader() As Boolean
-        Dim cnt As New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringCom)
+        Dim cnt As New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringCom)
         Dim sql As String
         ' Descending order on all four parts puts the highest version first. With no row at all,
         ' the header is not written and the run stops.
@@ -1068,14 +1068,14 @@ Public Class CkrBackup
             Using dr As SqlClient.SqlDataReader = cnt.ExecuteReader(sql)
                 If dr.HasRows Then
                     While dr.Read()
-                        major = DALLAVIK.CkrFunc.CnvCInt(dr("メジャー"), 0)
-                        minor = DALLAVIK.CkrFunc.CnvCInt(dr("マイナー"), 0)
-                        build = DALLAVIK.CkrFunc.CnvCInt(dr("ビルド"), 0)
-                        revison = DALLAVIK.CkrFunc.CnvCInt(dr("リビジョン"), 0)
+                        major = DALLAVIK.ElrezoFunc.CnvCInt(dr("メジャー"), 0)
+                        minor = DALLAVIK.ElrezoFunc.CnvCInt(dr("マイナー"), 0)
+                        build = DALLAVIK.ElrezoFunc.CnvCInt(dr("ビルド"), 0)
+                        revison = DALLAVIK.ElrezoFunc.CnvCInt(dr("リビジョン"), 0)
 
                     End While
                 Else
-                    DALLAVIK.CkrMessage.ShowInfomation("バージョン情報ファイルが正しく登録されていません。")
+                    DALLAVIK.ElrezoMessage.ShowInfomation("バージョン情報ファイルが正しく登録されていません。")
                     Return False
                 End If
             End Using

@@ -135,7 +135,7 @@ Public Class CkrCSVOutput
 				If Dlg.ShowDialog() Then
 					rtn = CreateCsv(Dlg.FileName, DataSource, Criteria, HeaderText)
 					If rtn = True Then
-						CkrMessage.IsShowMessageFileOutPut(Dlg.FileName)
+						ElrezoMessage.IsShowMessageFileOutPut(Dlg.FileName)
 					End If
 				End If
 
@@ -145,7 +145,7 @@ Public Class CkrCSVOutput
 			' CreateCsv failed or an exception was reported.
 			Return rtn
 		Catch ex As Exception
-			CkrMessage.ShowErrorMessage(ex, "")
+			ElrezoMessage.ShowErrorMessage(ex, "")
 			Return False
 		End Try
 	End Function
@@ -206,7 +206,7 @@ Public Class CkrCSVOutput
 
 						'循環処理中の列の値
 						'２０２０／０５／１４　追加　＞＞＞
-						Dim val As String = CkrFunc.CnvCStr(row(col.ColumnName), "")
+						Dim val As String = ElrezoFunc.CnvCStr(row(col.ColumnName), "")
 
 						'文字列の場合 区切り文字を退避
 						If col.DataType Is GetType(String) Then
@@ -236,10 +236,10 @@ Public Class CkrCSVOutput
 
 			Return True
 		Catch ioEx As IO.IOException
-			CkrMessage.IsShowMessageCsvFileLockeProcessError(FileName)
+			ElrezoMessage.IsShowMessageCsvFileLockeProcessError(FileName)
 			Return False
 		Catch ex As Exception
-			CkrMessage.ShowErrorMessage(ex, "")
+			ElrezoMessage.ShowErrorMessage(ex, "")
 			Return False
 		End Try
 	End Function

@@ -1,5 +1,5 @@
-Imports DALLAVIK.CkrDefinition
-Imports DALLAVIK.CkrFunc
+Imports DALLAVIK.ElrezoDefinition
+Imports DALLAVIK.ElrezoFunc
 
 
 Public Class CkrInit
@@ -24,69 +24,69 @@ Public Class CkrInit
 
             Dim strKotei As String = String.Empty
 
-            CkrEmsInfo.SystemPath = COMLIBRARY.ComFunc.MdlComValue.GetSystemPath()
-            CkrEmsInfo.DataPath = COMLIBRARY.ComFunc.MdlComValue.GetDataPath()
-            CkrEmsInfo.SystemKbn = GetSystemKbn()
-            CkrEmsInfo.ExcelPath = COMLIBRARY.ComFunc.MdlComValue.GetExcelPath()
-            CkrEmsInfo.SystemName = "CISA経理R"
+            ElrezoEmsInfo.SystemPath = COMLIBRARY.ComFunc.MdlComValue.GetSystemPath()
+            ElrezoEmsInfo.DataPath = COMLIBRARY.ComFunc.MdlComValue.GetDataPath()
+            ElrezoEmsInfo.SystemKbn = GetSystemKbn()
+            ElrezoEmsInfo.ExcelPath = COMLIBRARY.ComFunc.MdlComValue.GetExcelPath()
+            ElrezoEmsInfo.SystemName = "CISA経理R"
             ' This only checks that the Excel ProgID is registered. No Excel instance is created.
-            CkrEmsInfo.blnEXCEL_INSTALLED = Not IsNothing(System.Type.GetTypeFromProgID("Excel.Application"))
+            ElrezoEmsInfo.blnEXCEL_INSTALLED = Not IsNothing(System.Type.GetTypeFromProgID("Excel.Application"))
 
             COMLIBRARY.ComVal.ConfigFilePath = COMLIBRARY.ComFunc.MdlComValue.GetConfigFilePath
 
             COMLIBRARY.SqlServerDBConnect.UserID = "keiri"
             COMLIBRARY.SqlServerDBConnect.Password = "<DB_PASSWORD>"
             ' Copied after being assigned so both classes carry the same login.
-            CKRConnectionInfo.UserID = COMLIBRARY.SqlServerDBConnect.UserID
-            CKRConnectionInfo.Password = COMLIBRARY.SqlServerDBConnect.Password
+            ELREZOConnectionInfo.UserID = COMLIBRARY.SqlServerDBConnect.UserID
+            ELREZOConnectionInfo.Password = COMLIBRARY.SqlServerDBConnect.Password
 
             '機能別UDL設定
-            CKRConnectionInfo.ConnectionStringCom = CKRConnectionInfo.GetConnectionString("共通.udl")
-            CKRConnectionInfo.ConnectionStringKei = CKRConnectionInfo.GetConnectionString("経理.udl")
-            CKRConnectionInfo.ConnectionStringJuk = CKRConnectionInfo.GetConnectionString("重機.udl")
-            CKRConnectionInfo.ConnectionStringKyu = CKRConnectionInfo.GetConnectionString("給与.udl")
-            CKRConnectionInfo.ConnectionStringKnr = CKRConnectionInfo.GetConnectionString("管理.udl")
+            ELREZOConnectionInfo.ConnectionStringCom = ELREZOConnectionInfo.GetConnectionString("共通.udl")
+            ELREZOConnectionInfo.ConnectionStringKei = ELREZOConnectionInfo.GetConnectionString("経理.udl")
+            ELREZOConnectionInfo.ConnectionStringJuk = ELREZOConnectionInfo.GetConnectionString("重機.udl")
+            ELREZOConnectionInfo.ConnectionStringKyu = ELREZOConnectionInfo.GetConnectionString("給与.udl")
+            ELREZOConnectionInfo.ConnectionStringKnr = ELREZOConnectionInfo.GetConnectionString("管理.udl")
 
-            CKRConnectionInfo.ConnectionStringMst = CKRConnectionInfo.GetConnectionString("Master.udl")
-            CKRConnectionInfo.ConnectionStringKnM = CKRConnectionInfo.GetConnectionString("管理Master.udl")
+            ELREZOConnectionInfo.ConnectionStringMst = ELREZOConnectionInfo.GetConnectionString("Master.udl")
+            ELREZOConnectionInfo.ConnectionStringKnM = ELREZOConnectionInfo.GetConnectionString("管理Master.udl")
             ' DataSource is taken from 管理.udl only.
-            CKRConnectionInfo.DataSource = CKRConnectionInfo.GetDatasourceName("管理.udl")
+            ELREZOConnectionInfo.DataSource = ELREZOConnectionInfo.GetDatasourceName("管理.udl")
 
 
             '原価見積集計プログラムへの連携に利用するDBファイルに対するパスとOleDB接続文字列の設定
-            CKRConnectionInfo.GenkaDataSource = COMLIBRARY.ComFunc.MdlComValue.GetDataPath() & "\Db\Genka.mdb"
-            CKRConnectionInfo.ConnectionStringGenkaMdb = CKRConnectionInfo.GetOleDbConnectionString()
+            ELREZOConnectionInfo.GenkaDataSource = COMLIBRARY.ComFunc.MdlComValue.GetDataPath() & "\Db\Genka.mdb"
+            ELREZOConnectionInfo.ConnectionStringGenkaMdb = ELREZOConnectionInfo.GetOleDbConnectionString()
 
             ' Must run last because it reads through ConnectionStringCom set above.
             GetCf000()
 
         Catch ex As Exception
             '2004/11/04 共通関数でエラーの分岐をチェック
-            CkrMessage.ShowErrorMessage(ex, "")
+            ElrezoMessage.ShowErrorMessage(ex, "")
         End Try
     End Sub
 
     Private Shared Sub GetCf000()
-        Dim objDataCon As New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringCom)
+        Dim objDataCon As New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringCom)
         Dim strSQL As String
 
         ' This default stays when the table is missing, has no rows, or holds an undefined 年表示
         ' value.
-        CkrEmsInfo.NengoKbn = ENM_YEAR_DSP.Gengou
+        ElrezoEmsInfo.NengoKbn = ENM_YEAR_DSP.Gengou
 
         ' A SqlException, such as a missing CF000 table, is ignored and keeps the default. Other
         ' exceptions propagate to the shared constructor.
         Try
             strSQL = String.Format("SELECT * FROM CF000 WHERE ID={0}", 1)
-            CkrEmsInfo.CF000 = objDataCon.GetDataTable(strSQL)
+            ElrezoEmsInfo.CF000 = objDataCon.GetDataTable(strSQL)
 
-            If Not CkrEmsInfo.CF000 Is Nothing Then
+            If Not ElrezoEmsInfo.CF000 Is Nothing Then
                 ' If several rows match, the last one with a defined value wins.
-                For Each datRow As DataRow In CkrEmsInfo.CF000.Rows
+                For Each datRow As DataRow In ElrezoEmsInfo.CF000.Rows
 
                     '年号区分を設定   ※ 存在しない場合は初期値としている年号区分を利用する。
                     If [Enum].IsDefined(GetType(ENM_YEAR_DSP), CnvCInt(datRow("年表示"), 0)) Then
-                        CkrEmsInfo.NengoKbn = CType(CnvCInt(datRow("年表示"), 0), ENM_YEAR_DSP)
+                        ElrezoEmsInfo.NengoKbn = CType(CnvCInt(datRow("年表示"), 0), ENM_YEAR_DSP)
                     End If
 
                 Next

@@ -1,9 +1,9 @@
 Public Class CkrUserConfig
-    Private m_Config As COMLIBRARY.ConfigSetting
+    Private m_Config As ElrezoConfigSetting
 
     Public Sub New()
         ' The ConfigSetting is always constructed with an empty string argument.
-        m_Config = New COMLIBRARY.ConfigSetting(String.Empty)
+        m_Config = New ElrezoConfigSetting(String.Empty)
 
     End Sub
 

@@ -1,6 +1,6 @@
 Imports System.Text
 Imports COMLIBRARY
-Imports DALLAVIK.ElrezoCmn.KrsEnm
+Imports DALLAVIK.CkrCmn.KrsEnm
 
 ''' <summary>
 ''' Each method opens its own DataConnection objects from ELREZOConnectionInfo, except where the

@@ -282,13 +282,13 @@ Public Class ElrezoConfig
         End Set
     End Property
 
-    Friend Shared Function MyConfig() As ConfigSetting
+    Friend Shared Function MyConfig() As ElrezoConfigSetting
 
-        Dim config As ConfigSetting = Nothing
+        Dim config As ElrezoConfigSetting = Nothing
 
         Try
             ' On failure the error is shown and Nothing is returned to the caller.
-            config = New ConfigSetting("ElrezoApp.config")
+            config = New ElrezoConfigSetting("ElrezoApp.config")
         Catch ex As Exception
             ElrezoMessage.ShowErrorMessage(ex, "")
         End Try

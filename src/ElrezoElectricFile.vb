@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 Imports CKRVBRCONTROL
 Imports COMLIBRARY
-Imports DALLAVIK.ElrezoCmn.KrsEnm
+Imports DALLAVIK.CkrCmn.KrsEnm
 Imports Infragistics.Windows.DataPresenter
 
 ''' <summary>

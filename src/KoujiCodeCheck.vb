@@ -11,7 +11,7 @@ Partial Public Class KoujiCodeCheck
     Public Const STR_RESULT_GOOD = "〇"
     Public Const STR_RESULT_NG = "×"
 
-    Friend Shared m_elrezoObj As ElrezoInit
+    Friend Shared m_elrezoObj As CkrInit
     Friend Shared CommonConnection As COMLIBRARY.DataConnection
     Friend Shared AccountingConnection As COMLIBRARY.DataConnection
     Friend Shared MachineryConnection As COMLIBRARY.DataConnection
@@ -38,7 +38,7 @@ Partial Public Class KoujiCodeCheck
     Sub New()
         ' The connections are Shared, so constructing another instance replaces them for all
         ' instances.
-        m_elrezoObj = New ElrezoInit
+        m_elrezoObj = New CkrInit
         CommonConnection = New DataConnection(ELREZOConnectionInfo.ConnectionStringCom)
         AccountingConnection = New DataConnection(ELREZOConnectionInfo.ConnectionStringKei)
         MachineryConnection = New DataConnection(ELREZOConnectionInfo.ConnectionStringJuk)

@@ -1,4 +1,4 @@
-Public Class CkrDefinition
+Public Class ElrezoDefinition
 	''' <summary>
 	''' Numbering starts at 1, so 0, the default of an uninitialised variable, is not a member.
 	''' </summary>

@@ -9,7 +9,7 @@ Imports Infragistics.Windows.Editors
 ''' 基本処理関数集
 ''' </summary>
 ''' <remarks></remarks>
-Public Class CkrFunc
+Public Class ElrezoFunc
 
 #Region " 定数定義 "
     Public Enum ENM_DOKUJI_KBN
@@ -804,13 +804,13 @@ Public Class CkrFunc
         Dim strMsg As String = String.Empty
 
         If IsNothing(p_txtDate.Value) OrElse p_txtDate.Value Is DBNull.Value Then
-            CkrMessage.ShowInfomation($"{p_strItemName}が未入力です。")
+            ElrezoMessage.ShowInfomation($"{p_strItemName}が未入力です。")
             Return True
         End If
 
         ' Invalid text is rejected first, so CDate only sees a value the editor accepted.
         If Not p_txtDate.IsValueValid Then
-            CkrMessage.ShowInfomation($"{p_strItemName}が正しく入力されていません。")
+            ElrezoMessage.ShowInfomation($"{p_strItemName}が正しく入力されていません。")
             Return True
         End If
 
@@ -834,7 +834,7 @@ Public Class CkrFunc
             Return False
         End If
         If Not txtDate.IsValueValid Then
-            CkrMessage.ShowInfomation($"{p_strItemName}が正しく入力されていません。")
+            ElrezoMessage.ShowInfomation($"{p_strItemName}が正しく入力されていません。")
             Return True
         End If
 
@@ -879,7 +879,7 @@ Public Class CkrFunc
         End If
 
         If isError Then
-            CkrMessage.ShowInfomation(strMsg)
+            ElrezoMessage.ShowInfomation(strMsg)
         End If
 
         Return isError
@@ -895,7 +895,7 @@ Public Class CkrFunc
         Dim strMsg As String = String.Empty
 
         If CDate(p_txtStartDate.Value) > CDate(p_txtEndDate.Value) Then
-            CkrMessage.ShowInfomation($"{p_strStartName}が、{p_strEndName}を超えています。")
+            ElrezoMessage.ShowInfomation($"{p_strStartName}が、{p_strEndName}を超えています。")
             isError = True
         End If
 
@@ -938,7 +938,7 @@ Public Class CkrFunc
     Public Shared Function CheckFileUnLocked(ByVal strTargetFile As String) As Boolean
         Try
             If Not COMLIBRARY.ComFunc.MdlFile.IsFileUnLocked(strTargetFile) Then
-                CkrMessage.ShowInfomation(
+                ElrezoMessage.ShowInfomation(
                     "出力先に存在するファイルは、別のプログラムによって" + vbCrLf +
                     "開かれています。" + vbCrLf +
                     vbCrLf +
@@ -950,7 +950,7 @@ Public Class CkrFunc
             End If
 
         Catch ex As Exception
-            CkrMessage.ShowErrorMessage(ex, "")
+            ElrezoMessage.ShowErrorMessage(ex, "")
             Return False
         End Try
 
@@ -967,7 +967,7 @@ Public Class CkrFunc
     ''' back as an empty string.
     ''' </summary>
     Private Shared Function GetCmnMasterScaler(ByVal strSql As String) As String
-        Dim conMaster As New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringCom)
+        Dim conMaster As New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringCom)
         Return CnvCStr(conMaster.ExecuteScaler(strSql), "")
     End Function
 
@@ -984,7 +984,7 @@ Public Class CkrFunc
     '基本マスター取得
     Private Shared Function GetCkrMasterScaler(ByVal strSql As String) As String
         ' Same pattern on ConnectionStringKei.
-        Dim conMaster As New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringKei)
+        Dim conMaster As New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringKei)
         Return CnvCStr(conMaster.ExecuteScaler(strSql), "")
     End Function
 
@@ -1016,7 +1016,7 @@ Public Class CkrFunc
         Dim strSql As String
         ' KF12 is only queried when the account exists in KF10. Otherwise an empty string
         ' comes back without a second query.
-        Dim strCnt As String = CkrFunc.GetCkrMasterScaler($"select count(内部科目コード) from KF10 where 内部科目コード={NaibuKamokuCode}")
+        Dim strCnt As String = ElrezoFunc.GetCkrMasterScaler($"select count(内部科目コード) from KF10 where 内部科目コード={NaibuKamokuCode}")
         Dim i As Integer = CInt(strCnt)
         If i > 0 Then
             strSql = $"select 補助名称 from KF12 where 内部科目コード={NaibuKamokuCode} and 補助コード={HojoCode}"
@@ -1029,7 +1029,7 @@ Public Class CkrFunc
     Public Shared Function GetHojoRyakuName_KF12(ByVal NaibuKamokuCode As Integer, ByVal HojoCode As Integer) As String
 
         Dim strSql As String
-        Dim strCnt As String = CkrFunc.GetCkrMasterScaler($"select count(内部科目コード) from KF10 where 内部科目コード={NaibuKamokuCode}")
+        Dim strCnt As String = ElrezoFunc.GetCkrMasterScaler($"select count(内部科目コード) from KF10 where 内部科目コード={NaibuKamokuCode}")
         Dim i As Integer = CInt(strCnt)
         If i > 0 Then
             strSql = $"select 略名称 from KF12 where 内部科目コード={NaibuKamokuCode} and 補助コード={HojoCode}"
@@ -1058,7 +1058,7 @@ Public Class CkrFunc
     '給与マスター取得
     Private Shared Function GetCkyMasterScaler(ByVal strSql As String) As String
         ' Same pattern on ConnectionStringKyu.
-        Dim conMaster As New COMLIBRARY.DataConnection(CKRConnectionInfo.ConnectionStringKyu)
+        Dim conMaster As New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringKyu)
         Return CnvCStr(conMaster.ExecuteScaler(strSql), "")
     End Function
 
@@ -1092,14 +1092,14 @@ Public Class CkrFunc
 
 #Region "ConvertDate"
     Public Class ConvertDate
-        Public Shared Function ConvertDateToStringAuto(ByVal p_intDate As Integer, ByVal p_enmConvType As CkrDefinition.ENM_GNEGO_CONV, Optional ByVal p_GengouMode As Boolean = True) As String
+        Public Shared Function ConvertDateToStringAuto(ByVal p_intDate As Integer, ByVal p_enmConvType As ElrezoDefinition.ENM_GNEGO_CONV, Optional ByVal p_GengouMode As Boolean = True) As String
 
             Try
                 Dim strConvDate As String = String.Empty
 
                 ' Era output needs both the shared NengoKbn setting and p_GengouMode. Passing
                 ' False forces Western output even in era mode.
-                If CkrEmsInfo.NengoKbn = CkrDefinition.ENM_YEAR_DSP.Gengou AndAlso p_GengouMode Then
+                If ElrezoEmsInfo.NengoKbn = ElrezoDefinition.ENM_YEAR_DSP.Gengou AndAlso p_GengouMode Then
                     '元号モード
                     strConvDate = convertEra(p_intDate, p_enmConvType)
                 Else
@@ -1113,17 +1113,17 @@ Public Class CkrFunc
                         ' gives 1/5 and DelimiterHyphen gives 2024-1-5. Types not listed, such
                         ' as GengoOnly, give an empty string in Western mode.
                         Select Case p_enmConvType
-                            Case CkrDefinition.ENM_GNEGO_CONV.YearOnly
+                            Case ElrezoDefinition.ENM_GNEGO_CONV.YearOnly
                                 strConvDate = $"{outdate:yyyy年}"
-                            Case CkrDefinition.ENM_GNEGO_CONV.YearAndMonth
+                            Case ElrezoDefinition.ENM_GNEGO_CONV.YearAndMonth
                                 strConvDate = $"{outdate:yyyy年M月}"
-                            Case CkrDefinition.ENM_GNEGO_CONV.YearAndMonthAndDay
+                            Case ElrezoDefinition.ENM_GNEGO_CONV.YearAndMonthAndDay
                                 strConvDate = $"{outdate:yyyy年M月d日}"
-                            Case CkrDefinition.ENM_GNEGO_CONV.MonthAndDay
+                            Case ElrezoDefinition.ENM_GNEGO_CONV.MonthAndDay
                                 strConvDate = $"{outdate:M月d日}"
-                            Case CkrDefinition.ENM_GNEGO_CONV.MonthAndDayDelimiterSlash
+                            Case ElrezoDefinition.ENM_GNEGO_CONV.MonthAndDayDelimiterSlash
                                 strConvDate = $"{outdate:M/d}"
-                            Case CkrDefinition.ENM_GNEGO_CONV.DelimiterHyphen
+                            Case ElrezoDefinition.ENM_GNEGO_CONV.DelimiterHyphen
                                 strConvDate = $"{outdate:yyyy-M-d}"
                         End Select
                     End If
@@ -1139,7 +1139,7 @@ Public Class CkrFunc
         ''' <summary>
         ''' A p_intDate that is not a valid yyyyMMdd date returns an empty string.
         ''' </summary>
-        Public Shared Function convertEra(ByVal p_intDate As Integer, ByVal p_enmConvType As CkrDefinition.ENM_GNEGO_CONV, Optional ByRef p_conCom As COMLIBRARY.DataConnection = Nothing) As String
+        Public Shared Function convertEra(ByVal p_intDate As Integer, ByVal p_enmConvType As ElrezoDefinition.ENM_GNEGO_CONV, Optional ByRef p_conCom As COMLIBRARY.DataConnection = Nothing) As String
             Dim outdate As DateTime
             If DateTime.TryParseExact(p_intDate.ToString(), "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, outdate) Then
                 Return convertEra(outdate, p_enmConvType, p_conCom)
@@ -1148,12 +1148,12 @@ Public Class CkrFunc
             End If
         End Function
 
-        Public Shared Function convertEra(ByVal p_datDate As Date, ByVal p_enmConvType As CkrDefinition.ENM_GNEGO_CONV, ByRef p_conCom As COMLIBRARY.DataConnection) As String
+        Public Shared Function convertEra(ByVal p_datDate As Date, ByVal p_enmConvType As ElrezoDefinition.ENM_GNEGO_CONV, ByRef p_conCom As COMLIBRARY.DataConnection) As String
 
             Try
                 Dim convdate As String = String.Empty
 
-                For Each row As DataRow In CkrEmsInfo.CF000.Rows
+                For Each row As DataRow In ElrezoEmsInfo.CF000.Rows
                     ' Era slots are tried from 5 down to 1, and the first slot with a filled
                     ' name whose range contains the date wins. Slots with an empty name are
                     ' skipped.
@@ -1173,7 +1173,7 @@ Public Class CkrFunc
 
                             ' GengoOnly returns the era name alone and skips the year
                             ' arithmetic.
-                            If p_enmConvType = CkrDefinition.ENM_GNEGO_CONV.GengoOnly Then
+                            If p_enmConvType = ElrezoDefinition.ENM_GNEGO_CONV.GengoOnly Then
                                 convdate = row(strGengoCol).ToString()
                                 Exit For
                             End If
@@ -1184,29 +1184,29 @@ Public Class CkrFunc
                             ' Types not listed, such as MonthAndDay, leave the result empty.
                             ' Month and day are zero-padded only in the Value forms.
                             Select Case p_enmConvType
-                                Case CkrDefinition.ENM_GNEGO_CONV.YearOnly
+                                Case ElrezoDefinition.ENM_GNEGO_CONV.YearOnly
                                     'yyyy年
                                     convdate = $"{row(strGengoCol).ToString()}{era_year}年"
-                                Case CkrDefinition.ENM_GNEGO_CONV.YearAndMonth
+                                Case ElrezoDefinition.ENM_GNEGO_CONV.YearAndMonth
                                     'yyyy年M月
                                     convdate = $"{row(strGengoCol).ToString()}{era_year}年{p_datDate.Month}月"
-                                Case CkrDefinition.ENM_GNEGO_CONV.YearAndMonthAndDay
+                                Case ElrezoDefinition.ENM_GNEGO_CONV.YearAndMonthAndDay
                                     'yyyy年M月d日
                                     convdate = $"{row(strGengoCol).ToString()}{era_year}年{p_datDate.Month}月{p_datDate.Day}日"
-                                Case CkrDefinition.ENM_GNEGO_CONV.DelimiterHyphen
+                                Case ElrezoDefinition.ENM_GNEGO_CONV.DelimiterHyphen
                                     'yyyy-M-d
                                     convdate = $"{row(strGengoCol).ToString()}{era_year}-{p_datDate.Month}-{p_datDate.Day}"
 
-                                Case CkrDefinition.ENM_GNEGO_CONV.YearValue
+                                Case ElrezoDefinition.ENM_GNEGO_CONV.YearValue
                                     'yyyy
                                     convdate = $"{era_year}"
-                                Case CkrDefinition.ENM_GNEGO_CONV.YearAndMonthDelimiterSlash
+                                Case ElrezoDefinition.ENM_GNEGO_CONV.YearAndMonthDelimiterSlash
                                     'yyyy/M
                                     convdate = $"{era_year}/{p_datDate.Month}"
-                                Case CkrDefinition.ENM_GNEGO_CONV.YearAndMonthValue
+                                Case ElrezoDefinition.ENM_GNEGO_CONV.YearAndMonthValue
                                     'yyyyMM
                                     convdate = $"{era_year}{p_datDate.Month:00}"
-                                Case CkrDefinition.ENM_GNEGO_CONV.YearAndMonthAndDayValue
+                                Case ElrezoDefinition.ENM_GNEGO_CONV.YearAndMonthAndDayValue
                                     'yyyyMMdd
                                     convdate = $"{era_year}{p_datDate.Month:00}{p_datDate.Day:00}"
                             End Select
