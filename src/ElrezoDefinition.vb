@@ -102,6 +102,8 @@ Public Class ElrezoDefinition
 		Pdf
 		''' <summary>CSVファイル</summary>
 		Csv
+		''' <summary>簡易Excel</summary>
+		Easy_Excel
 	End Enum
 
 	''' <summary>新データ区分</summary>

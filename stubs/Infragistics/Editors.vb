@@ -1,0 +1,40 @@
+' Stand-in for the Infragistics WPF editors (Infragistics.Windows.Editors), which cannot be had
+' here: only the members that DALLAVIK uses.
+Imports System.Windows
+Imports System.Windows.Controls
+Imports System.Windows.Markup
+
+<Assembly: XmlnsDefinition("http://infragistics.com/Editors", "Infragistics.Windows.Editors")>
+
+Namespace Windows.Editors
+
+    ''' <summary>
+    ''' A date editor. Its value is valid when it is empty or a date.
+    ''' </summary>
+    Public Class XamDateTimeEditor
+        Inherits Control
+
+        Public Property Value As Object
+
+        Public ReadOnly Property IsValueValid As Boolean
+            Get
+                Return Value Is Nothing OrElse IsDBNull(Value) OrElse IsDate(Value)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' A combo box whose DropDownClosed event is a routed-event handler.
+    ''' </summary>
+    Public Class XamComboEditor
+        Inherits ComboBox
+
+        Public Shadows Event DropDownClosed As RoutedEventHandler
+
+        Protected Overrides Sub OnDropDownClosed(e As EventArgs)
+            MyBase.OnDropDownClosed(e)
+            RaiseEvent DropDownClosed(Me, New RoutedEventArgs())
+        End Sub
+    End Class
+
+End Namespace
