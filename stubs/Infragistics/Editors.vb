@@ -9,11 +9,10 @@ Imports System.Windows.Markup
 Namespace Windows.Editors
 
     ''' <summary>
-    ''' A date editor. Its value is valid when it is empty or a date.
+    ''' A date editor: its value, valid when it is empty or a date. Not a control here, so that the
+    ''' code that only takes one as a parameter also runs where WPF is missing.
     ''' </summary>
     Public Class XamDateTimeEditor
-        Inherits Control
-
         Public Property Value As Object
 
         Public ReadOnly Property IsValueValid As Boolean
