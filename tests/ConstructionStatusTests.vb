@@ -26,12 +26,20 @@ Public Class ConstructionStatusTests
                                     .貸方外税消費税 = provisionalTax, .貸方内税消費税 = 0, .削除ＦＬＧ = 1})
     End Sub
 
+    ''' <summary>
+    ''' Job 100 is a previous-period job (its contract 0 of month 0); job 200 is registered in
+    ''' month 5.
+    ''' </summary>
+    Private Shared Sub AddPreviousAndLaterJobs(db As TestDatabase)
+        db.Insert("KF22", New With {.工事コード = 100, .登録月数 = 0})
+        db.Insert("KF25", New With {.工事コード = 100, .登録月数 = 0, .契約No = 0})
+        db.Insert("KF22", New With {.工事コード = 200, .登録月数 = 5})
+    End Sub
+
     <Fact>
     Public Sub KojDecisionTellsPreviousPeriodLaterAndCurrentJobs()
         Using db = NewDatabase()
-            db.Insert("KF22", New With {.工事コード = 100, .登録月数 = 0})
-            db.Insert("KF25", New With {.工事コード = 100, .登録月数 = 0, .契約No = 0})
-            db.Insert("KF22", New With {.工事コード = 200, .登録月数 = 5})
+            AddPreviousAndLaterJobs(db)
 
             Assert.Equal(KRS_ZENKIKOJI.YES, ElrezoCmnFunc.KojDecision(3, 100))
             Assert.Equal(KRS_ZENKIKOJI.BEFORE, ElrezoCmnFunc.KojDecision(3, 200))
@@ -52,11 +60,8 @@ Public Class ConstructionStatusTests
     <Fact>
     Public Sub GetKanseiOutcomesFollowTheJobsState()
         Using db = NewDatabase()
-            ' a previous-period job, a job registered after the month, a job booked as unfinished
-            ' work, and a job with no amounts at all
-            db.Insert("KF22", New With {.工事コード = 100, .登録月数 = 0})
-            db.Insert("KF25", New With {.工事コード = 100, .登録月数 = 0, .契約No = 0})
-            db.Insert("KF22", New With {.工事コード = 200, .登録月数 = 5})
+            AddPreviousAndLaterJobs(db)
+            ' besides those two, a job booked as unfinished work and a job with no amounts at all
             db.Insert("KF22", New With {.工事コード = 300, .登録月数 = 1, .未成工事取扱区分 = 1})
             db.Insert("KF22", New With {.工事コード = 500, .登録月数 = 1, .未成工事取扱区分 = 0})
 
