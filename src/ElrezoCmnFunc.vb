@@ -888,7 +888,7 @@ Public Class ElrezoCmnFunc
     If SyoriMonth <> 0 Then
       strSyoriM = String.Format("{0}", SyoriMonth)
     Else
-      strSyoriM = "(SELECT 現在処理月 FROM SF001 WHERE 会社コード = (SELECT 会社コード FROM SF000 WHERE ID = 1))"
+      strSyoriM = "(SELECT 現在処理月 FROM SF001 WHERE 会社コード = (SELECT 現在処理会社コード FROM SF000 WHERE ID = 1))"
     End If
 
     Dim StrBld As New StringBuilder
@@ -897,7 +897,7 @@ Public Class ElrezoCmnFunc
       .AppendLine("時間換算区分 ")
       .AppendLine("FROM SF010 ")
       .AppendLine("WHERE ")
-      .AppendLine("会社コード = (SELECT 会社コード FROM SF000 WHERE ID = 1) AND ")
+      .AppendLine("会社コード = (SELECT 現在処理会社コード FROM SF000 WHERE ID = 1) AND ")
       .AppendFormat("処理月数 = {0} ", strSyoriM)
     End With
     Dim dt As DataTable = conKyu.GetDataTable(StrBld.ToString)

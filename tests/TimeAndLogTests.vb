@@ -31,6 +31,22 @@ Public Class TimeAndLogTests
     End Sub
 
     <Fact>
+    Public Sub ConvLongTimeReadsOnlyTheCurrentCompany()
+        Using db As New TestDatabase
+            ' company 2 is current; company 1's row comes last
+            db.Insert("SF000", New With {.ID = 1, .現在処理会社コード = 2})
+            db.Insert("SF001", New With {.会社コード = 2, .現在処理月 = 5})
+            db.Insert("SF001", New With {.会社コード = 1, .現在処理月 = 6})
+            db.Insert("SF010", New With {.会社コード = 2, .処理月数 = 5, .時間換算区分 = 2})
+            db.Insert("SF010", New With {.会社コード = 1, .処理月数 = 5, .時間換算区分 = 1})
+            db.Insert("SF010", New With {.会社コード = 1, .処理月数 = 6, .時間換算区分 = 1})
+
+            Assert.Equal("1:30", ConvLongTime(90, 5))
+            Assert.Equal("1:30", ConvLongTime(90, 0))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UpdateKF710StampsTheVoucher()
         Using db As New TestDatabase
             Dim con As New COMLIBRARY.DataConnection(db.ConnectionString)
