@@ -275,7 +275,7 @@ Public Class CheckNyukin
                             objSql.AppendLine(" SUM(貸方 - 借方 + 消費税) AS 金額")
                         End If
                         objSql.AppendLine("FROM KF80")
-                        objSql.AppendLine("LEFT JOIN KF10 ON KF10.内部科目コード = KF80.内部科目コード")
+                        objSql.AppendLine("INNER JOIN KF10 ON KF10.内部科目コード = KF80.内部科目コード")
                         objSql.AppendLine("              AND KF10.工事入力区分   = {0}")
                         objSql.AppendLine("WHERE KF80.工事コード={1}")
 
