@@ -448,15 +448,15 @@ Public Class ElrezoElectricFile
         Dim fn As String = String.Empty
         Dim dt As String = String.Empty
 
-        ' ID is a property passed ByRef, so VB writes the owner ID read from the found file name
-        ' back into Me.ID after the call. When a file is found, both ID and the row's 電子ファイルID
-        ' hold that owner. When none is found, ID keeps its value.
-        If Me.EFileExists(dr, ID, fn, dt) Then
+        ' The owner ID read from the found file name goes to the row's 電子ファイルID; the signed-on
+        ' ID stays as it is.
+        Dim ownerId As Integer
+        If Me.EFileExists(dr, ownerId, fn, dt) Then
             dr("電子ファイルINFO") = STR_EFILEDSP_EFILEEXISTS
             dr("電子ファイルDATE") = dt
             dr("電子ファイルフラグ") = True
             dr("電子ファイル削除フラグ") = True
-            dr("電子ファイルID") = ID
+            dr("電子ファイルID") = ownerId
             dr("電子ファイル名") = fn
             dr("電子ファイルSTATE") = ENM_EFILE_STATE.Initial
         Else
@@ -480,14 +480,13 @@ Public Class ElrezoElectricFile
         Dim fn As String = String.Empty
         Dim dt As String = String.Empty
 
-        ' As above, the ID property passed ByRef gets the found file's owner ID written back into
-        ' Me.ID.
-        If Me.EFileExists(dr, idx, ID, fn, dt) Then
+        Dim ownerId As Integer
+        If Me.EFileExists(dr, idx, ownerId, fn, dt) Then
             dr(String.Format("電子ファイルINFO{0}", idx)) = STR_EFILEDSP_EFILEEXISTS
             dr(String.Format("電子ファイルDATE{0}", idx)) = dt
             dr(String.Format("電子ファイルフラグ{0}", idx)) = True
             dr(String.Format("電子ファイル削除フラグ{0}", idx)) = True
-            dr(String.Format("電子ファイルID{0}", idx)) = ID
+            dr(String.Format("電子ファイルID{0}", idx)) = ownerId
             dr(String.Format("電子ファイル名{0}", idx)) = fn
             dr(String.Format("電子ファイルSTATE{0}", idx)) = ENM_EFILE_STATE.Initial
         Else
@@ -505,12 +504,11 @@ Public Class ElrezoElectricFile
     Public Sub SetInitialEfileExists(ByRef dr As DataRow)
         Dim fn As String = String.Empty
         Dim dt As String = String.Empty
+        Dim ownerId As Integer
 
         Select Case IsDatakbn
             Case KRS_DATKBN.FURIKAE
-                ' Passing the ID property ByRef here also writes the found owner ID back into
-                ' Me.ID.
-                If Me.EFileExists(dr, ID, fn, dt) Then
+                If Me.EFileExists(dr, ownerId, fn, dt) Then
                     dr("電子ファイル有無") = "有"
                     dr("電子ファイルDATE") = dt
                 Else
@@ -524,7 +522,7 @@ Public Class ElrezoElectricFile
                 dr("電子ファイル名") = String.Empty
                 dr("電子ファイルSTATE") = ENM_EFILE_STATE.None
             Case KRS_DATKBN.SHIHARAI, KRS_DATKBN.SHIIRE
-                If Me.EFileExists(dr, ID, fn, dt) Then
+                If Me.EFileExists(dr, ownerId, fn, dt) Then
                     dr("電子ファイル有無") = "有"
                     dr("電子ファイルDATE") = dt
                 Else
@@ -537,12 +535,11 @@ Public Class ElrezoElectricFile
     Public Sub SetInitialEfileExists(ByRef dr As DataRow, idx As Integer)
         Dim fn As String = String.Empty
         Dim dt As String = String.Empty
+        Dim ownerId As Integer
 
         Select Case IsDatakbn
             Case KRS_DATKBN.FURIKAE
-                ' Passing the ID property ByRef here also writes the found owner ID back into
-                ' Me.ID.
-                If Me.EFileExists(dr, ID, fn, dt) Then
+                If Me.EFileExists(dr, ownerId, fn, dt) Then
                     dr(String.Format("電子ファイル有無{0}", idx)) = "有"
                     dr(String.Format("電子ファイルDATE{0}", idx)) = dt
                 Else
@@ -556,7 +553,7 @@ Public Class ElrezoElectricFile
                 dr(String.Format("電子ファイル名{0}", idx)) = String.Empty
                 dr(String.Format("電子ファイルSTATE{0}", idx)) = ENM_EFILE_STATE.None
             Case KRS_DATKBN.SHIHARAI, KRS_DATKBN.SHIIRE
-                If Me.EFileExists(dr, ID, fn, dt) Then
+                If Me.EFileExists(dr, ownerId, fn, dt) Then
                     dr(String.Format("電子ファイル有無{0}", idx)) = "有"
                     dr(String.Format("電子ファイルDATE{0}", idx)) = dt
                 Else

@@ -88,6 +88,24 @@ Public Class ElectricFileTests
     End Sub
 
     <Fact>
+    Public Sub AFileOfAnotherOwnerKeepsTheSignedOnID()
+        Using db = NewDatabase()
+            Dim store As String = Path.Combine(db.Folder, "EFile", STR_INSTANCE)
+            Directory.CreateDirectory(store)
+            File.WriteAllText(Path.Combine(store, "3-0-20240410-40-00000005.pdf"), "receipt")
+            Dim ef As New ElrezoElectricFile(KRS_DATKBN.SHIIRE) With {.ID = 1}
+            Dim dr As DataRow = NewRow("月数", 1, "伝票日付", 20240410, "伝票No", 5)
+
+            ef.SetInitialEfileInfo(dr)
+            ef.SetInitialEfileExists(dr)
+
+            Assert.Equal(3, dr("電子ファイルID"))
+            Assert.Equal("有", dr("電子ファイル有無"))
+            Assert.Equal(1, ef.ID)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RowsWithoutAStoredFileAreCleared()
         Using db = NewDatabase()
             Dim ef As New ElrezoElectricFile(KRS_DATKBN.SHIIRE) With {.ID = 2}
