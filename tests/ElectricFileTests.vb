@@ -41,6 +41,13 @@ Public Class ElectricFileTests
         File.WriteAllText(Path.Combine(db.Folder, "EFile Temp", kbn.ToString("00"), tempName), "receipt")
     End Sub
 
+    ''' <summary>A file already stored by an earlier session.</summary>
+    Private Shared Sub PutStoredFile(db As TestDatabase, fileName As String)
+        Dim folder As String = Path.Combine(db.Folder, "EFile", STR_INSTANCE)
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, fileName), "receipt")
+    End Sub
+
     ''' <summary>
     ''' Renaming and deleting a stored file go through My.Computer.FileSystem.DeleteFile, which
     ''' Mono's Visual Basic runtime gets wrong (it deletes a folder of that name), so those two
@@ -90,9 +97,7 @@ Public Class ElectricFileTests
     <Fact>
     Public Sub AFileOfAnotherOwnerKeepsTheSignedOnID()
         Using db = NewDatabase()
-            Dim store As String = Path.Combine(db.Folder, "EFile", STR_INSTANCE)
-            Directory.CreateDirectory(store)
-            File.WriteAllText(Path.Combine(store, "3-0-20240410-40-00000005.pdf"), "receipt")
+            PutStoredFile(db, "3-0-20240410-40-00000005.pdf")
             Dim ef As New ElrezoElectricFile(KRS_DATKBN.SHIIRE) With {.ID = 1}
             Dim dr As DataRow = NewRow("月数", 1, "伝票日付", 20240410, "伝票No", 5)
 
@@ -124,9 +129,7 @@ Public Class ElectricFileTests
     <Fact>
     Public Sub SetInitialEfileExistsMarksTransferVouchersWithAFile()
         Using db = NewDatabase()
-            Dim store As String = Path.Combine(db.Folder, "EFile", STR_INSTANCE)
-            Directory.CreateDirectory(store)
-            File.WriteAllText(Path.Combine(store, "1-0-20240410-50-00000007.pdf"), "receipt")
+            PutStoredFile(db, "1-0-20240410-50-00000007.pdf")
             Dim ef As New ElrezoElectricFile(KRS_DATKBN.FURIKAE)
             Dim withFile As DataRow = NewRow("月数", 1, "伝票日付", 20240410, "伝票No", 7)
             Dim without As DataRow = NewRow("月数", 1, "伝票日付", 20240410, "伝票No", 8)
