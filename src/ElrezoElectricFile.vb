@@ -973,7 +973,7 @@ Public Class ElrezoElectricFile
                         File.Copy(fromFilePath, toFilePath, True)
                         MakeLog(toFilePath, STC_LOG_OPE.Add, "明細日付変更によるファイル追加")
                         My.Computer.FileSystem.DeleteFile(fromFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
-                        MakeLog(toFilePath, STC_LOG_OPE.Delete, "明細日付変更によるファイル削除")
+                        MakeLog(fromFilePath, STC_LOG_OPE.Delete, "明細日付変更によるファイル削除")
                     End If
                 End If
             Else
@@ -1019,7 +1019,7 @@ Public Class ElrezoElectricFile
                         File.Copy(fromFilePath, toFilePath, True)
                         MakeLog(toFilePath, STC_LOG_OPE.Add, "明細日付変更によるファイル追加")
                         My.Computer.FileSystem.DeleteFile(fromFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
-                        MakeLog(toFilePath, STC_LOG_OPE.Delete, "明細日付変更によるファイル削除")
+                        MakeLog(fromFilePath, STC_LOG_OPE.Delete, "明細日付変更によるファイル削除")
                     End If
                 End If
             Else
@@ -1051,18 +1051,18 @@ Public Class ElrezoElectricFile
             toFilePath = Path.Combine(Me.IsEFilePath, Me.MakeEFileName(dr, Path.GetExtension(ElrezoFunc.CnvCStr(dr("電子ファイルTEMP"), "")), False))
 
             If File.Exists(fromFilePath) Then
-                File.Copy(fromFilePath, toFilePath)
+                File.Copy(fromFilePath, toFilePath, True)
                 MakeLog(toFilePath, STC_LOG_OPE.Add, "登録済みファイル変更によるファイル追加")
             End If
 
             'ファイルが設定されていれば、削除処理
             fromFilePath = ElrezoFunc.CnvCStr(dr("電子ファイル名"), "")
-            ' The old stored name is deleted only after the new file is copied. If the copy
-            ' throws, the old file stays in place.
+            ' The old stored name is deleted only after the new file is copied, and not when the
+            ' new file took its name.
             If Not String.IsNullOrEmpty(fromFilePath) Then
                 fromFilePath = Path.Combine(Me.IsEFilePath, fromFilePath)
 
-                If File.Exists(fromFilePath) Then
+                If File.Exists(fromFilePath) AndAlso fromFilePath <> toFilePath Then
                     My.Computer.FileSystem.DeleteFile(fromFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
                     MakeLog(fromFilePath, STC_LOG_OPE.Delete, "登録済みファイル変更による削除")
                 End If
@@ -1086,7 +1086,7 @@ Public Class ElrezoElectricFile
             toFilePath = Path.Combine(Me.IsEFilePath, Me.MakeEFileName(dr, Path.GetExtension(ElrezoFunc.CnvCStr(dr(String.Format("電子ファイルTEMP{0}", idx)), "")), idx, False))
 
             If File.Exists(fromFilePath) Then
-                File.Copy(fromFilePath, toFilePath)
+                File.Copy(fromFilePath, toFilePath, True)
                 MakeLog(toFilePath, STC_LOG_OPE.Add, "登録済みファイル変更によるファイル追加")
             End If
 
@@ -1095,7 +1095,7 @@ Public Class ElrezoElectricFile
             If Not String.IsNullOrEmpty(fromFilePath) Then
                 fromFilePath = Path.Combine(Me.IsEFilePath, fromFilePath)
 
-                If File.Exists(fromFilePath) Then
+                If File.Exists(fromFilePath) AndAlso fromFilePath <> toFilePath Then
                     My.Computer.FileSystem.DeleteFile(fromFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
                     MakeLog(fromFilePath, STC_LOG_OPE.Delete, "登録済みファイル変更による削除")
                 End If

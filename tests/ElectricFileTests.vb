@@ -48,11 +48,6 @@ Public Class ElectricFileTests
         File.WriteAllText(Path.Combine(folder, fileName), "receipt")
     End Sub
 
-    ''' <summary>
-    ''' Renaming and deleting a stored file go through My.Computer.FileSystem.DeleteFile, which
-    ''' Mono's Visual Basic runtime gets wrong (it deletes a folder of that name), so those two
-    ''' steps are followed through the code and not run here.
-    ''' </summary>
     <Fact>
     Public Sub AFileIsStoredFoundReplacedAndLogged()
         Using db = NewDatabase()
@@ -91,6 +86,46 @@ Public Class ElectricFileTests
             Assert.Contains(",2,server,", lines(1))
             Assert.Contains("KPK1000,追加,ユーザー操作による新規追加", lines(1))
             Assert.Contains("追加,登録済みファイル変更によるファイル追加", lines(2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AStoredFileIsRenamedRepickedAndDeleted()
+        Using db = NewDatabase()
+            Dim store As String = Path.Combine(db.Folder, "EFile", STR_INSTANCE)
+            Dim oldPath As String = Path.Combine(store, "2-0-20240410-40-00000005.pdf")
+            Dim newPath As String = Path.Combine(store, "2-0-20240412-40-00000005.pdf")
+            PutStoredFile(db, Path.GetFileName(oldPath))
+            Dim ef As New ElrezoElectricFile(KRS_DATKBN.SHIIRE) With {.ID = 2}
+            Assert.True(ef.CreateDensiFileDirectory())
+
+            ' the voucher's date changes: the stored file takes the new name
+            Dim dr As DataRow = NewRow("月数", 1, "伝票日付", 20240412, "伝票No", 5, "電子ファイル名", Path.GetFileName(oldPath))
+            ef.SetDataRowEFileState(dr, ENM_EFILE_STATE.Modify)
+            Assert.True(ef.UpdateEFile(dr))
+            Assert.False(File.Exists(oldPath))
+            Assert.Equal("receipt", File.ReadAllText(newPath))
+
+            ' deleted, then a new file of the same type picked: it replaces the stored one
+            File.WriteAllText(Path.Combine(db.Folder, "EFile Temp", "40", "00000001.pdf"), "new receipt")
+            dr("電子ファイル名") = Path.GetFileName(newPath)
+            dr("電子ファイルTEMP") = "00000001.pdf"
+            ef.SetDataRowEFileState(dr, ENM_EFILE_STATE.ModifyAndDelete)
+            Assert.True(ef.UpdateEFile(dr))
+            Assert.Equal("new receipt", File.ReadAllText(newPath))
+
+            ' deleted
+            ef.SetDataRowEFileState(dr, ENM_EFILE_STATE.Delete)
+            Assert.True(ef.UpdateEFile(dr))
+            Assert.False(File.Exists(newPath))
+
+            ef.WriteLogfile()
+            Dim lines As String() = File.ReadAllLines(Path.Combine(store, "Log", "EFilelog.log"), Encoding.GetEncoding("Shift-JIS"))
+            Assert.Equal(5, lines.Length)
+            Assert.Contains("追加,明細日付変更によるファイル追加," & newPath, lines(1))
+            Assert.Contains("削除,明細日付変更によるファイル削除," & oldPath, lines(2))
+            Assert.Contains("追加,登録済みファイル変更によるファイル追加," & newPath, lines(3))
+            Assert.Contains("削除,ユーザー操作による削除," & newPath, lines(4))
         End Using
     End Sub
 
