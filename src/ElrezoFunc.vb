@@ -1313,7 +1313,7 @@ Public Class ElrezoFunc
                         End Select
 
                     Case 9
-                        strWork = ConvertDate.convertSlash(strWork)
+                        strWork = strWork.Replace("/", "")
 
                         If IsNothing(strWork) Then
                             strDate2 = ""

@@ -51,6 +51,7 @@ Public Class DateTextTests
         Assert.Equal("4020305", ConvertDate.convertEra("19900305"))
         Assert.Equal("H020305", ConvertDate.convertEra("19900305", 2))
         Assert.Equal("402/03/05", ConvertDate.convertEra("1990/03/05"))
+        Assert.Equal("1990/03/05", ConvertDate.convertEra("402/03/05"))
         Assert.Equal("H02/03/05", ConvertDate.convertEra("1990/03/05", 2))
         Assert.Equal("", ConvertDate.convertEra("19900305", 9))
         Assert.Equal("", ConvertDate.convertEra("199003"))
