@@ -318,6 +318,8 @@ Public Class CheckNyukin
                         Else
                             .CumulativeAmount = .CurrentAmount + GetDenpyoSum(MonthNo + 1, 19)
                         End If
+                    Else
+                        .CumulativeAmount = .CurrentAmount
                     End If
 
                     '-----------------------------------------------------------------------
