@@ -139,10 +139,12 @@ Public Class CkrCSVOutput
 					End If
 				End If
 
+			Else
+				rtn = CreateCsv(Path.Combine(IsCsvPath, IsCsvFileName & ".csv"), DataSource, Criteria, HeaderText)
 			End If
 
-			' This is True also when the dialog is cancelled or not shown. It is False only when
-			' CreateCsv failed or an exception was reported.
+			' This is True also when the dialog is cancelled. It is False only when CreateCsv
+			' failed or an exception was reported.
 			Return rtn
 		Catch ex As Exception
 			ElrezoMessage.ShowErrorMessage(ex, "")
