@@ -83,6 +83,7 @@ Public Class ElrezoDialogEFilePasswordBox : Inherits COMWINDOW.ComDialog
                         End While
                     Else
                         ElrezoMessage.ShowInfomation("ID、パスワードが登録されていません。")
+                        Return
                     End If
                 End Using
 
