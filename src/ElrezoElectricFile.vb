@@ -980,12 +980,18 @@ Public Class ElrezoElectricFile
                 '--- 登録確定済みの情報をファイルの一時格納場所における変更で更新される場合
                 fromFilePath = Path.Combine(Me.IsEFileTempPath, ElrezoFunc.CnvCStr(dr("電子ファイルTEMP"), ""))
                 ' The staged file overwrites any stored file of the new name. The extension comes
-                ' from the temp name, which is the picked file's.
+                ' from the temp name, which is the picked file's. A stored file under another name
+                ' (extension, owner ID or keys) is then deleted, as in ModifyAndDeleteEfile.
                 toFilePath = Path.Combine(Me.IsEFilePath, Me.MakeEFileName(dr, Path.GetExtension(ElrezoFunc.CnvCStr(dr("電子ファイルTEMP"), "")), False))
 
                 If File.Exists(fromFilePath) Then
                     File.Copy(fromFilePath, toFilePath, True)
                     MakeLog(toFilePath, STC_LOG_OPE.Add, "登録済みファイル変更によるファイル追加")
+                    fromFilePath = Path.Combine(Me.IsEFilePath, ElrezoFunc.CnvCStr(dr("電子ファイル名"), ""))
+                    If File.Exists(fromFilePath) AndAlso fromFilePath <> toFilePath Then
+                        My.Computer.FileSystem.DeleteFile(fromFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                        MakeLog(fromFilePath, STC_LOG_OPE.Delete, "登録済みファイル変更による削除")
+                    End If
                 End If
             End If
 
@@ -1030,6 +1036,11 @@ Public Class ElrezoElectricFile
                 If File.Exists(fromFilePath) Then
                     File.Copy(fromFilePath, toFilePath, True)
                     MakeLog(toFilePath, STC_LOG_OPE.Add, "登録済みファイル変更によるファイル追加")
+                    fromFilePath = Path.Combine(Me.IsEFilePath, ElrezoFunc.CnvCStr(dr(String.Format("電子ファイル名{0}", idx)), ""))
+                    If File.Exists(fromFilePath) AndAlso fromFilePath <> toFilePath Then
+                        My.Computer.FileSystem.DeleteFile(fromFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                        MakeLog(fromFilePath, STC_LOG_OPE.Delete, "登録済みファイル変更による削除")
+                    End If
                 End If
             End If
 

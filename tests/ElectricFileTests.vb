@@ -78,14 +78,22 @@ Public Class ElectricFileTests
             Assert.True(ef.UpdateEFile(dr))
             Assert.Equal("new receipt", File.ReadAllText(stored))
 
+            ' a file of another type takes the stored one's place
+            Stage(db, 40, "00000003.xlsx")
+            dr("電子ファイルTEMP") = "00000003.xlsx"
+            Assert.True(ef.UpdateEFile(dr))
+            Assert.False(File.Exists(stored))
+            Assert.True(File.Exists(Path.ChangeExtension(stored, ".xlsx")))
+
             ' every step is logged, after a header, once written out
             ef.WriteLogfile()
             Dim lines As String() = File.ReadAllLines(Path.Combine(store, "Log", "EFilelog.log"), Encoding.GetEncoding("Shift-JIS"))
-            Assert.Equal(3, lines.Length)
+            Assert.Equal(5, lines.Length)
             Assert.StartsWith("年月日,", lines(0))
             Assert.Contains(",2,server,", lines(1))
             Assert.Contains("KPK1000,追加,ユーザー操作による新規追加", lines(1))
             Assert.Contains("追加,登録済みファイル変更によるファイル追加", lines(2))
+            Assert.Contains("削除,登録済みファイル変更による削除," & stored, lines(4))
         End Using
     End Sub
 
