@@ -141,9 +141,9 @@ Public Class CkrBackup
     Public Property FilePath As String
         Get
             If String.IsNullOrEmpty(_FilePath) Then
-                ' Until TextFilePath is assigned through its setter, this yields the directory of
-                ' the text file, not a file path.
-                _FilePath = IO.Path.GetDirectoryName(Me.TextFilePath)
+                ' Until TextFilePath is assigned through its setter, the device file is built from
+                ' the default text file path as the setter builds it.
+                _FilePath = IO.Path.Combine(IO.Path.GetDirectoryName(Me.TextFilePath), IO.Path.GetFileNameWithoutExtension(Me.TextFilePath))
             End If
             Return _FilePath
         End Get
@@ -742,8 +742,13 @@ Public Class CkrBackup
             ' "X.txt" becomes "X給与.txt". The setter moves FilePath along with it, so the second
             ' device file is "X給与".
             Me.TextFilePath = System.IO.Path.Combine(IO.Path.GetDirectoryName(TextFilePath), String.Format("{0}給与{1}", System.IO.Path.GetFileNameWithoutExtension(TextFilePath), STR_BACKUP_EXTENTION))
-            ' rtn is reassigned here, so the value returned for Kimatsu reflects the second pass.
-            rtn = Me.WriteBkDbInfoHeader()
+            ' A second pair left by an earlier run of the same day is removed, as the first one is
+            ' on overwrite, so that BACKUP does not append to it.
+            System.IO.File.Delete(Me.TextFilePath)
+            System.IO.File.Delete(Me.FilePath)
+            ' The second pass runs only when the first succeeded, so the value returned for
+            ' Kimatsu reflects both passes.
+            rtn = rtn AndAlso Me.WriteBkDbInfoHeader()
             '既存のデバイスがあれば削除
             rtn = rtn AndAlso Me.DropDevice()
 
@@ -823,7 +828,7 @@ Public Class CkrBackup
         Select Case IsBackupMode
             ' Only these modes report success here; the other modes leave it to the caller.
             Case ENM_BACKUP_MODE.Keiri, ENM_BACKUP_MODE.Dayly, ENM_BACKUP_MODE.Kyuyo
-                DALLAVIK.ElrezoMessage.ShowInfomation("バックアップファイルを作成しました。")
+                If rtn Then DALLAVIK.ElrezoMessage.ShowInfomation("バックアップファイルを作成しました。")
             Case Else
 
         End Select
@@ -901,7 +906,7 @@ Public Class CkrBackup
 
 
         '正常終了
-        Call ElrezoMessage.ShowInfomation("処理が完了しました。")
+        If rtn Then Call ElrezoMessage.ShowInfomation("処理が完了しました。")
 
         Return rtn
 
@@ -973,8 +978,8 @@ Public Class CkrBackup
             With backCommand
                 .AppendLine(String.Format("ALTER DATABASE {0}", dbNm))
                 ' ROLLBACK IMMEDIATE rolls back and disconnects other sessions so that RESTORE can
-                ' get exclusive access. The three statements run in order, and an exception at any
-                ' step skips the rest.
+                ' get exclusive access. The three statements run in order; once the database is in
+                ' single-user mode, MULTI_USER is set again even when RESTORE fails.
                 .AppendLine("SET SINGLE_USER")
                 .AppendLine("WITH ROLLBACK IMMEDIATE")
             End With
@@ -991,15 +996,17 @@ Public Class CkrBackup
                 .AppendLine(String.Format("WITH FILE = {0}", getDbFileNo(database)))
             End With
 
-            Me.m_connection.ExecuteNonQuery(backCommand.ToString())
+            Try
+                Me.m_connection.ExecuteNonQuery(backCommand.ToString())
+            Finally
+                With backCommand 'ALTER DATABASE {0}MST SET MULTI_USER
+                    .Clear()
+                    .AppendLine(String.Format("ALTER DATABASE {0}", dbNm))
+                    .AppendLine("SET MULTI_USER")
+                End With
 
-            With backCommand 'ALTER DATABASE {0}MST SET MULTI_USER
-                .Clear()
-                .AppendLine(String.Format("ALTER DATABASE {0}", dbNm))
-                .AppendLine("SET MULTI_USER")
-            End With
-
-            Me.m_connection.ExecuteNonQuery(backCommand.ToString())
+                Me.m_connection.ExecuteNonQuery(backCommand.ToString())
+            End Try
 
         Catch ex As Exception
             Call DALLAVIK.ElrezoMessage.ShowErrorMessage(ex, "")
