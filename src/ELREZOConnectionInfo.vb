@@ -105,46 +105,46 @@ Public Class ELREZOConnectionInfo
                 Case "共通.udl"
                     InitialDatabaseCom = objCon.Database
                     If Not String.IsNullOrEmpty(objCon.DataSource) Then
-                        ' The data source must be in "host\instance" form. Without a backslash,
-                        ' index 1 does not exist and an IndexOutOfRangeException is thrown.
+                        ' The data source is in "host\instance" form. A host alone (the default
+                        ' instance) gives an empty instance name.
                         HostNameCom = objCon.DataSource.Split("\")(0)
-                        InstanceNameCom = objCon.DataSource.Split("\")(1)
+                        InstanceNameCom = (objCon.DataSource & "\").Split("\")(1)
                     End If
                 Case "経理.udl"
                     InitialDatabaseKei = objCon.Database
                     If Not String.IsNullOrEmpty(objCon.DataSource) Then
                         HostNameKei = objCon.DataSource.Split("\")(0)
-                        InstanceNameKei = objCon.DataSource.Split("\")(1)
+                        InstanceNameKei = (objCon.DataSource & "\").Split("\")(1)
                     End If
                 Case "重機.udl"
                     InitialDatabaseJuk = objCon.Database
                     If Not String.IsNullOrEmpty(objCon.DataSource) Then
                         HostNameJuk = objCon.DataSource.Split("\")(0)
-                        InstanceNameJuk = objCon.DataSource.Split("\")(1)
+                        InstanceNameJuk = (objCon.DataSource & "\").Split("\")(1)
                     End If
                 Case "給与.udl"
                     InitialDatabaseKyu = objCon.Database
                     If Not String.IsNullOrEmpty(objCon.DataSource) Then
                         HostNameKyu = objCon.DataSource.Split("\")(0)
-                        InstanceNameKyu = objCon.DataSource.Split("\")(1)
+                        InstanceNameKyu = (objCon.DataSource & "\").Split("\")(1)
                     End If
                 Case "管理.udl"
                     InitialDatabaseKnr = objCon.Database
                     If Not String.IsNullOrEmpty(objCon.DataSource) Then
                         HostNameKnr = objCon.DataSource.Split("\")(0)
-                        InstanceNameKnr = objCon.DataSource.Split("\")(1)
+                        InstanceNameKnr = (objCon.DataSource & "\").Split("\")(1)
                     End If
                 Case "Master.udl"
                     InitialDatabaseMst = objCon.Database
                     If Not String.IsNullOrEmpty(objCon.DataSource) Then
                         HostNameMst = objCon.DataSource.Split("\")(0)
-                        InstanceNameMst = objCon.DataSource.Split("\")(1)
+                        InstanceNameMst = (objCon.DataSource & "\").Split("\")(1)
                     End If
                 Case "管理Master.udl"
                     InitialDatabaseKnM = objCon.Database
                     If Not String.IsNullOrEmpty(objCon.DataSource) Then
                         HostNameKnM = objCon.DataSource.Split("\")(0)
-                        InstanceNameKnM = objCon.DataSource.Split("\")(1)
+                        InstanceNameKnM = (objCon.DataSource & "\").Split("\")(1)
                     End If
             End Select
 
