@@ -164,10 +164,9 @@ Public Class ElrezoConfigSetting
 
     Public Function GetValue(Of enmType)(ByVal p_enmKey As String) As enmType
         Try
-            ' The stored value is a String, so this cast succeeds only when enmType is String or
-            ' Object. Any other type gives the default of enmType, which for an enum is the member
-            ' with value 0.
-            Return DirectCast(CType(GetValue(p_enmKey), Object), enmType)
+            ' The stored String is converted to enmType, such as "1" to an Integer, Boolean or
+            ' enum. A value that cannot be converted gives the default of enmType.
+            Return CType(CType(GetValue(p_enmKey), Object), enmType)
         Catch ex As Exception
             Return Nothing
         End Try

@@ -51,6 +51,7 @@ Public Class ConfigFileTests
             Dim reread As New ElrezoConfigSetting("DALLAVIK.config")
             Assert.Equal("SV01", reread.GetValue(ElrezoConfigSetting.ENM_SETTING_NAME.ServerName))
             Assert.Equal("10", reread.GetValue(Of String)("DIALOG_TOP"))
+            Assert.Equal(10, reread.GetValue(Of Integer)("DIALOG_TOP"))
             Assert.True(reread.Remove("DIALOG_TOP"))
             Assert.Null(New ElrezoConfigSetting("DALLAVIK.config").GetValue("DIALOG_TOP"))
         End Using
