@@ -270,15 +270,15 @@ Public Class ElrezoConfig
     ''' </summary>
     ''' <param name="strKey">キー名</param>
     ''' <returns>取得データ</returns>
-    ''' <remarks>null時例外</remarks>
+    ''' <remarks>ファイルを開けない時はNothing</remarks>
     Public Shared Property ElrezoConfigValue(strKey As String) As String
         Get
             ' A new ConfigSetting for ElrezoApp.config is built on every get and set, so nothing
             ' is cached between calls.
-            Return ElrezoConfig.MyConfig().GetValue(strKey)
+            Return ElrezoConfig.MyConfig()?.GetValue(strKey)
         End Get
         Set(value As String)
-            ElrezoConfig.MyConfig().SetValue(strKey, value)
+            ElrezoConfig.MyConfig()?.SetValue(strKey, value)
         End Set
     End Property
 
