@@ -155,10 +155,10 @@ Public Class CheckNyukin
                 '-----------------------------------------------------------------------
                 If intKarCtl = 7 Then
                     ' The first matching rule wins: debit before credit, and advance (element 7)
-                    ' before completion (element 9). An element 7 side is skipped only when the
-                    ' other side is element 9 with account code 0. Only contract category 1
-                    ' qualifies.
-                    If intKasCtl <> 9 OrElse CreditAccountCode <> 0 Then
+                    ' before completion (element 9). An element 7 side is skipped when the other
+                    ' side is an element 9 account, as in GetDenpyoSum: such entries net to zero.
+                    ' Only contract category 1 qualifies.
+                    If intKasCtl <> 9 OrElse CreditAccountCode = 0 Then
                         If intKarKeiyaku = 1 Then
                             m_stcDsp.ConstructionCode = DebitConstructionCode
                             m_stcDsp.CheckKbn = ENM_CHECK.Advance
@@ -169,7 +169,7 @@ Public Class CheckNyukin
                 End If
 
                 If intKasCtl = 7 Then
-                    If intKarCtl <> 9 OrElse DebitAccountCode <> 0 Then
+                    If intKarCtl <> 9 OrElse DebitAccountCode = 0 Then
                         If intKasKeiyaku = 1 Then
                             m_stcDsp.ConstructionCode = CreditConstructionCode
                             m_stcDsp.CheckKbn = ENM_CHECK.Advance
