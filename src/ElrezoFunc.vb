@@ -186,7 +186,7 @@ Public Class ElrezoFunc
         ' IsDefined is given an Integer, so EnumType must have Integer as its underlying type,
         ' or IsDefined throws ArgumentException.
         If [Enum].IsDefined(GetType(EnumType), CnvCInt(p_obj)) Then
-            Return DirectCast(p_obj, EnumType)
+            Return DirectCast([Enum].ToObject(GetType(EnumType), CnvCInt(p_obj)), EnumType)
         Else
             Return p_default
         End If
@@ -748,7 +748,9 @@ Public Class ElrezoFunc
         Dim strDefaultDate As String = ""
         ' InvariantInfo keeps the slash literal so the text compares with STR_DEFAULT_DATE.
         ' The time of day is dropped.
-        strDefaultDate = CDate(p_objDate).ToString("yyyy/MM/dd", System.Globalization.DateTimeFormatInfo.InvariantInfo)
+        If p_objDate IsNot DBNull.Value Then
+            strDefaultDate = CDate(p_objDate).ToString("yyyy/MM/dd", System.Globalization.DateTimeFormatInfo.InvariantInfo)
+        End If
 
         If strDefaultDate = STR_DEFAULT_DATE Then
             Return String.Empty
@@ -887,14 +889,15 @@ Public Class ElrezoFunc
     End Function
 
     ''' <summary>
-    ''' Returns True only when the start is strictly later than the end, so equal dates pass.
+    ''' Returns True only when the start is strictly later than the end, so equal dates pass, and
+    ''' so does an empty end.
     ''' </summary>
     Public Shared Function CompareDateTimeValue(ByVal p_txtStartDate As XamDateTimeEditor, p_txtEndDate As XamDateTimeEditor, Optional ByVal p_strStartName As String = "開始日", Optional ByVal p_strEndName As String = "終了日") As Boolean
 
         Dim isError As Boolean = False
         Dim strMsg As String = String.Empty
 
-        If CDate(p_txtStartDate.Value) > CDate(p_txtEndDate.Value) Then
+        If Not IsNothing(p_txtEndDate.Value) AndAlso CDate(p_txtStartDate.Value) > CDate(p_txtEndDate.Value) Then
             ElrezoMessage.ShowInfomation($"{p_strStartName}が、{p_strEndName}を超えています。")
             isError = True
         End If

@@ -32,6 +32,8 @@ Public Class ConversionTests
     Public Sub CnvEnumValueKeepsDefinedValuesOnly()
         Assert.Equal(KRS_KOJIKANSEI.NO, CnvEnumValue(2, KRS_KOJIKANSEI.ERR))
         Assert.Equal(KRS_KOJIKANSEI.ERR, CnvEnumValue(4, KRS_KOJIKANSEI.ERR))
+        ' a value read from a data row as text
+        Assert.Equal(KRS_KOJIKANSEI.NO, CnvEnumValue("2", KRS_KOJIKANSEI.ERR))
     End Sub
 
     <Fact>
@@ -79,6 +81,7 @@ Public Class ConversionTests
     Public Sub ConvertDateValueBlanksTheDefaultDate()
         Assert.Equal("", ConvertDateValue(New Date(1900, 1, 1)))
         Assert.Equal("2024/01/05", ConvertDateValue(New Date(2024, 1, 5, 13, 0, 0)))
+        Assert.Equal("", ConvertDateValue(DBNull.Value))
         Assert.Equal(DBNull.Value, ConvertDateValue(New Date(1900, 1, 1), False))
         Assert.Equal(New Date(1900, 1, 1), ConvertDateValue(DBNull.Value, True))
         Assert.Equal(New Date(2024, 1, 5, 13, 0, 0), ConvertDateValue(New Date(2024, 1, 5, 13, 0, 0), False))
