@@ -126,7 +126,7 @@ Public Class CkrCSVOutput
 
 				Dlg.Filter = "CSVファイル (*.csv)|*.csv"
 
-				Dlg.InitialDirectory = ""
+				Dlg.InitialDirectory = IsCsvPath
 				' When IsCsvFileName is Nothing, the VB concatenation yields just ".csv".
 				Dlg.FileName = IsCsvFileName & ".csv"
 
