@@ -70,7 +70,7 @@ Public Class ELREZOConnectionInfo
         Dim objCon As New OleDbConnection
         ' Opening with "File Name=" makes OLE DB load the init string from the UDL file under
         ' DataPath\Udls, so DataSource and Database below reflect the file's current contents.
-        objCon.ConnectionString = String.Format("File Name={0}", Path.Combine(ElrezoEmsInfo.DataPath, "Udls", p_strUdl.ToString))
+        objCon.ConnectionString = String.Format("File Name={0}", Path.Combine(ElrezoEmsInfo.DataPath, "Udls", p_strUdl))
 
         '///////////////////////////////////////////////////////////////////////
         ' UDL ファイル内の接続文字を取得する
@@ -162,9 +162,8 @@ Public Class ELREZOConnectionInfo
     ''' no data source.
     ''' </summary>
     Public Shared Function GetDatasourceName(ByVal p_strUdl As String) As String
-        Dim sqlCsb As New SqlConnectionStringBuilder
         Dim objCon As New OleDbConnection
-        objCon.ConnectionString = String.Format("File Name={0}", Path.Combine(ElrezoEmsInfo.DataPath, "Udls", p_strUdl.ToString))
+        objCon.ConnectionString = String.Format("File Name={0}", Path.Combine(ElrezoEmsInfo.DataPath, "Udls", p_strUdl))
         Return objCon.DataSource
     End Function
 
@@ -191,13 +190,13 @@ Public Class ELREZOConnectionInfo
 
         Dim strFileName As String
         Dim strDataSource As String
-        Dim strPasswd As String
+        Dim strDbName As String
 
         Select Case p_strUdl
             Case "共通.udl"
-                ' strPasswd holds the database name that is written as Initial Catalog, e.g. a
-                ' year code of "05" gives "Cmn_database_05".
-                strPasswd = String.Format("Cmn_database_{0}", p_nendoCd)
+                ' The database name is written as Initial Catalog, e.g. a year code of "05" gives
+                ' "Cmn_database_05".
+                strDbName = String.Format("Cmn_database_{0}", p_nendoCd)
                 If String.IsNullOrEmpty(hostName) Then
                     hostName = HostNameCom
                 End If
@@ -205,7 +204,7 @@ Public Class ELREZOConnectionInfo
                     instanceName = InstanceNameCom
                 End If
             Case "経理.udl"
-                strPasswd = String.Format("Kr_database_{0}", p_nendoCd)
+                strDbName = String.Format("Kr_database_{0}", p_nendoCd)
                 If String.IsNullOrEmpty(hostName) Then
                     hostName = HostNameKei
                 End If
@@ -213,7 +212,7 @@ Public Class ELREZOConnectionInfo
                     instanceName = InstanceNameKei
                 End If
             Case "重機.udl"
-                strPasswd = String.Format("Jk_database_{0}", p_nendoCd)
+                strDbName = String.Format("Jk_database_{0}", p_nendoCd)
                 If String.IsNullOrEmpty(hostName) Then
                     hostName = HostNameJuk
                 End If
@@ -222,7 +221,7 @@ Public Class ELREZOConnectionInfo
                 End If
             Case "給与.udl"
                 ' The remaining subsystems use one fixed database name regardless of year.
-                strPasswd = "Ky_database"
+                strDbName = "Ky_database"
                 If String.IsNullOrEmpty(hostName) Then
                     hostName = HostNameKyu
                 End If
@@ -230,7 +229,7 @@ Public Class ELREZOConnectionInfo
                     instanceName = InstanceNameKyu
                 End If
             Case "管理.udl"
-                strPasswd = "Keiri2_database"
+                strDbName = "Keiri2_database"
                 If String.IsNullOrEmpty(hostName) Then
                     hostName = HostNameKnr
                 End If
@@ -238,7 +237,7 @@ Public Class ELREZOConnectionInfo
                     instanceName = InstanceNameKnr
                 End If
             Case "Master.udl"
-                strPasswd = "Master"
+                strDbName = "Master"
                 If String.IsNullOrEmpty(hostName) Then
                     hostName = HostNameMst
                 End If
@@ -246,7 +245,7 @@ Public Class ELREZOConnectionInfo
                     instanceName = InstanceNameMst
                 End If
             Case "管理Master.udl"
-                strPasswd = "Master"
+                strDbName = "Master"
                 If String.IsNullOrEmpty(hostName) Then
                     hostName = HostNameKnM
                 End If
@@ -273,7 +272,7 @@ Public Class ELREZOConnectionInfo
             objSw.Write(Environment.NewLine)
             objSw.Write("; Everything after this line is an OLE DB initstring")
             objSw.Write(Environment.NewLine)
-            objSw.Write(String.Format("Provider=SQLOLEDB.1;Password={0};Persist Security Info=True;User ID=keiri;Initial Catalog={1};Data Source={2}", "YOUR_DB_PASSWORD", strPasswd, strDataSource))
+            objSw.Write(String.Format("Provider=SQLOLEDB.1;Password={0};Persist Security Info=True;User ID=keiri;Initial Catalog={1};Data Source={2}", "YOUR_DB_PASSWORD", strDbName, strDataSource))
             objSw.Close()
 
         End Using
@@ -283,43 +282,43 @@ Public Class ELREZOConnectionInfo
         ' that file.
         Select Case p_strUdl
             Case "共通.udl"
-                InitialDatabaseCom = strPasswd
+                InitialDatabaseCom = strDbName
                 InstanceNameCom = instanceName
                 HostNameCom = hostName
 
                 ConnectionStringCom = GetConnectionString("共通.udl")
             Case "経理.udl"
-                InitialDatabaseKei = strPasswd
+                InitialDatabaseKei = strDbName
                 InstanceNameKei = instanceName
                 HostNameKei = hostName
 
                 ConnectionStringKei = GetConnectionString("経理.udl")
             Case "重機.udl"
-                InitialDatabaseJuk = strPasswd
+                InitialDatabaseJuk = strDbName
                 InstanceNameJuk = instanceName
                 HostNameJuk = hostName
 
                 ConnectionStringJuk = GetConnectionString("重機.udl")
             Case "給与.udl"
-                InitialDatabaseKyu = strPasswd
+                InitialDatabaseKyu = strDbName
                 InstanceNameKyu = instanceName
                 HostNameKyu = hostName
 
                 ConnectionStringKyu = GetConnectionString("給与.udl")
             Case "管理.udl"
-                InitialDatabaseKnr = strPasswd
+                InitialDatabaseKnr = strDbName
                 InstanceNameKnr = instanceName
                 HostNameKnr = hostName
 
                 ConnectionStringKnr = GetConnectionString("管理.udl")
             Case "Master.udl"
-                InitialDatabaseMst = strPasswd
+                InitialDatabaseMst = strDbName
                 InstanceNameMst = instanceName
                 HostNameMst = hostName
 
                 ConnectionStringMst = GetConnectionString("Master.udl")
             Case "管理Master.udl"
-                InitialDatabaseKnM = strPasswd
+                InitialDatabaseKnM = strDbName
                 InstanceNameKnM = instanceName
                 HostNameKnM = hostName
 
