@@ -75,11 +75,11 @@ Public Class ElrezoDialogEFilePasswordBox : Inherits COMWINDOW.ComDialog
             Try
                 clsConKei.Open()
 
-                Using drKF71 = clsConKei.ExecuteReader(strSQL)
-                    If drKF71.HasRows Then
-                        While drKF71.Read()
-                            strPassword = ElrezoFunc.CnvCStr(drKF71("権限パスワード"), String.Empty)
-                            drKF71.NextResult()
+                Using drKF08 = clsConKei.ExecuteReader(strSQL)
+                    If drKF08.HasRows Then
+                        While drKF08.Read()
+                            strPassword = ElrezoFunc.CnvCStr(drKF08("権限パスワード"), String.Empty)
+                            drKF08.NextResult()
                         End While
                     Else
                         ElrezoMessage.ShowInfomation("ID、パスワードが登録されていません。")
