@@ -64,10 +64,10 @@ Module NetAddConnect
 
         With NetRes
 
-            ' The 3 here equals RESOURCEDISPLAYTYPE_SHARE, and the 1 is RESOURCETYPE_DISK.
+            ' The 1 is RESOURCETYPE_DISK.
             .dwScope = 2
             .dwType = 1
-            .dwDisplayType = 3
+            .dwDisplayType = RESOURCEDISPLAYTYPE_SHARE
             .dwUsage = 0
 
             ' ドライブ文字は
@@ -98,7 +98,6 @@ Module NetAddConnect
             End If
 
         Catch ex As Exception
-            Dim msg As String = "ファイルのコピーに失敗しました " & ex.Message
 
         Finally
             ' This runs on every exit, including Return False. A non-zero fForce cancels the
