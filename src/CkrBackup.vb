@@ -508,7 +508,7 @@ Public Class CkrBackup
     Public Function CheckFilePath() As Boolean
         Try
             '指定されたパスの絶対パスを取得
-            Dim fullPath As String = System.IO.Path.GetFullPath(TextFilePath)
+            System.IO.Path.GetFullPath(TextFilePath)
 
         Catch ex As ArgumentException
             Call ElrezoMessage.ShowInfomation("ファイルパスに使用できない文字が含まれています。")

@@ -22,8 +22,6 @@ Public Class CkrInit
     Shared Sub New()
         Try
 
-            Dim strKotei As String = String.Empty
-
             ElrezoEmsInfo.SystemPath = COMLIBRARY.ComFunc.MdlComValue.GetSystemPath()
             ElrezoEmsInfo.DataPath = COMLIBRARY.ComFunc.MdlComValue.GetDataPath()
             ElrezoEmsInfo.SystemKbn = GetSystemKbn()

@@ -826,7 +826,6 @@ Public Class ElrezoCmnFunc
   ''' </summary>
   Public Shared Function MakeShoriYmdStringKy(ByVal SyoriMonth As Integer) As String
     Dim conCom As New DataConnection(ELREZOConnectionInfo.ConnectionStringCom)
-    Dim strRet As String = String.Empty
 
     '管理日付のモードを取得
     Dim strSql As String = String.Format("SELECT * FROM CF000 WHERE ID={0}", 1)

@@ -803,8 +803,6 @@ Public Class ElrezoFunc
     ''' </summary>
     Public Shared Function CheckDateTimeValue(ByRef p_txtDate As XamDateTimeEditor, Optional ByVal p_strItemName As String = "日付") As Boolean
 
-        Dim strMsg As String = String.Empty
-
         If IsNothing(p_txtDate.Value) OrElse p_txtDate.Value Is DBNull.Value Then
             ElrezoMessage.ShowInfomation($"{p_strItemName}が未入力です。")
             Return True
@@ -829,7 +827,6 @@ Public Class ElrezoFunc
     Public Shared Function CheckDateTimeValue(ByRef p_celSubject As Cell, Optional ByVal p_strItemName As String = "日付") As Boolean
 
         Dim txtDate As XamDateTimeEditor = TryCast(CellValuePresenter.FromCell(p_celSubject).Editor, XamDateTimeEditor)
-        Dim strMsg As String = String.Empty
         ' An empty cell is allowed and returns False without a message.
         If IsNothing(txtDate.Value) OrElse
             txtDate.Value Is DBNull.Value Then
@@ -895,7 +892,6 @@ Public Class ElrezoFunc
     Public Shared Function CompareDateTimeValue(ByVal p_txtStartDate As XamDateTimeEditor, p_txtEndDate As XamDateTimeEditor, Optional ByVal p_strStartName As String = "開始日", Optional ByVal p_strEndName As String = "終了日") As Boolean
 
         Dim isError As Boolean = False
-        Dim strMsg As String = String.Empty
 
         If Not IsNothing(p_txtEndDate.Value) AndAlso CDate(p_txtStartDate.Value) > CDate(p_txtEndDate.Value) Then
             ElrezoMessage.ShowInfomation($"{p_strStartName}が、{p_strEndName}を超えています。")

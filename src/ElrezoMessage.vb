@@ -207,16 +207,12 @@ Public Class ElrezoMessage
 
     Public Shared Function IsShowMessageRowCopy() As Boolean
 
-        Dim strMsgPrevious As String = String.Empty
-
         ' Copying defaults to Yes, unlike the other confirmations.
         Return IsShowMessageYesNo("選択されたデータを複写します。よろしいですか？", True)
 
     End Function
 
     Public Shared Function IsShowMessageRowDelete() As Boolean
-
-        Dim strMsgPrevious As String = String.Empty
 
         ' The user cannot decline here. The method always returns True after an information box
         ' saying the removal takes effect only after the confirm button.
@@ -232,8 +228,6 @@ Public Class ElrezoMessage
     ''' </summary>
     ''' <returns></returns>
     Public Shared Function IsShowMessagePrePrint() As Boolean
-
-        Dim strMsgPrevious As String = String.Empty
 
         Return IsShowMessageYesNo("現在編集されている内容があります。" & Environment.NewLine &
                                   "編集されている内容を確定してから印刷します。" & Environment.NewLine &
