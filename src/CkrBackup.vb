@@ -83,8 +83,6 @@ Public Class CkrBackup
     ''' </summary>
     Public Function GetPrivateProfileString(ByVal lpAppName As String, ByVal lpKeyName As String, ByRef lpReturnedString As StringBuilder) As Boolean
         Try
-            Dim btmp As Boolean
-
             'プロファイルのファイル名
             Dim lpFileName As String = Me.TextFilePath
 
@@ -106,8 +104,7 @@ Public Class CkrBackup
             'キー値がなかったら文字列「DBERROR」で戻ってくる
 
             '取得できた場合はそのままもどる
-            btmp = True
-            Return btmp
+            Return True
         Catch ex As Exception
             Throw New DbInfoFileErrorException("ファイルエラーが発生しました。")
         End Try
@@ -116,8 +113,6 @@ Public Class CkrBackup
 
     Public Function WritePrivateProfileString(ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String) As Boolean
         Try
-            Dim btmp As Boolean
-
             'プロファイルのファイル名
             Dim lpFileName As String = Me.TextFilePath
 
@@ -129,8 +124,7 @@ Public Class CkrBackup
                 Throw New DbInfoFileErrorException("ファイルエラーが発生しました。")
             End If
 
-            btmp = True
-            Return btmp
+            Return True
         Catch ex As Exception
             Throw New DbInfoFileErrorException("ファイルエラーが発生しました。")
         End Try

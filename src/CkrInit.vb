@@ -109,12 +109,8 @@ Public Class CkrInit
     ''' <remarks></remarks>
     Private Shared Function GetSystemKbn() As String
 
-        Dim strKotei As String = String.Empty
-
-        strKotei = "SystemKbn"
-
         ' Reads the registry value named SystemKbn.
-        Return COMLIBRARY.ComFunc.MdlComValue.GetRegistryInfo(strKotei)
+        Return COMLIBRARY.ComFunc.MdlComValue.GetRegistryInfo("SystemKbn")
     End Function
 
 #End Region

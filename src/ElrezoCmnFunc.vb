@@ -908,7 +908,6 @@ Public Class ElrezoCmnFunc
     Return ConvLongTime(intMin, DspKbn)
   End Function
   Public Shared Function ConvLongTime(ByVal intMin As Integer, Optional ByVal DspKbn As ElrezoCmnFunc.ENM_TIMEDSP_MODE = ElrezoCmnFunc.ENM_TIMEDSP_MODE.TIMEDSP_60) As String
-    Dim strRet As String
     Dim minusflg As Boolean = False
     Dim WkStr As String = ""
     ' The sign is removed before splitting, so integer division and Mod work on a positive
@@ -931,8 +930,7 @@ Public Class ElrezoCmnFunc
         WkStr = String.Format("{0}:{1:00}", intH, intM)
     End Select
     If minusflg = True Then
-      strRet = WkStr
-      WkStr = "-" & strRet
+      WkStr = "-" & WkStr
     End If
 
     Return WkStr
