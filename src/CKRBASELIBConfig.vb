@@ -63,7 +63,7 @@ Public Class CKRBASELIBConfig
                     Dim val As Object = Nothing
                     Select Case member.FieldType.Name
                         Case "Boolean"
-                            val = CBool(If(CStr(value) = "True", True, False))
+                            val = If(CStr(value) = "True", True, False)
                         Case "Visibility"
                             val = If(CStr(value) = "Visible", Visibility.Visible, Visibility.Collapsed)
                         Case "Int32"

@@ -169,7 +169,7 @@ Public Class ElrezoConfig
 
         Try
             If TypeOf (p_enmKey) Is [Enum] Then
-                blnRtn = SetValue([Enum].GetName(p_enmKey.GetType(), p_enmKey) & CStr(p_option), p_strValue)
+                blnRtn = SetValue([Enum].GetName(p_enmKey.GetType(), p_enmKey) & p_option, p_strValue)
             End If
         Catch ex As Exception
 
