@@ -760,23 +760,23 @@ Public Class ElrezoCmnFunc
         Select Case ElrezoEmsInfo.NengoKbn
           Case ElrezoDefinition.ENM_YEAR_DSP.Gengou
             Dim strGengo As String
-            Dim num As Integer
+            Dim intNen As Integer
 
             strGengo = String.Empty
             For Each dr As DataRow In ElrezoEmsInfo.CF000.Rows
               ' Same era search as in MakeShoriYmString, applied to the year taken from intYM.
               For index = 5 To 1 Step -1
                 strGengo = ElrezoFunc.CnvCStr(dr(String.Format("年号{0}年号名称", index)), "")
-                num = (intRet - ElrezoFunc.CnvCInt(dr(String.Format("年号{0}西暦変換数値", index)), 0))
-                If num > 0 Then
+                intNen = (intRet - ElrezoFunc.CnvCInt(dr(String.Format("年号{0}西暦変換数値", index)), 0))
+                If intNen > 0 Then
                   Exit For
                 End If
               Next
             Next
-            If num = 1 Then
+            If intNen = 1 Then
               strWk = String.Format("{0}元年", strGengo)
             Else
-              strWk = String.Format("{0}{1}年", strGengo, num)
+              strWk = String.Format("{0}{1}年", strGengo, intNen)
             End If
           Case ElrezoDefinition.ENM_YEAR_DSP.Seireki
             strWk = String.Format("{0}年", intRet)

@@ -219,28 +219,28 @@ Public Class ElrezoElectricFile
         If Not IsServer Then
             If Not NetConnect.NetAddConnect.ConnectShareWithCredentials(IsShareFolder, Nothing, Nothing) Then Return False
         End If
-        Dim ad As DataTable = New DataConnection(ELREZOConnectionInfo.ConnectionStringKei).GetDataTable("SELECT * FROM KF08")
+        Dim dtKF08 As DataTable = New DataConnection(ELREZOConnectionInfo.ConnectionStringKei).GetDataTable("SELECT * FROM KF08")
         ' Starts True, so an empty KF08 table also counts as having no passwords and skips the
         ' dialog.
         Dim IsAllPassZero As Boolean = True
 
-        For Each dr As DataRow In ad.Rows
+        For Each dr As DataRow In dtKF08.Rows
             IsAllPassZero = IsAllPassZero AndAlso String.IsNullOrEmpty(ElrezoFunc.CnvCStr(dr("権限パスワード"), ""))
         Next
 
         ' With no passwords set, everyone works as ID 1, the admin.
         If IsAllPassZero Then
-            Dim flag = CreateDensiFileDirectory()
+            Dim IsDirectoryReady = CreateDensiFileDirectory()
             ID = 1
             IsUserLevel = ENM_USER_LEVEL.Admin
-            Return flag
+            Return IsDirectoryReady
         End If
 
         '電子ファイルパスワードダイアログボックスを生成・表示
         Dim dlg As New ElrezoDialogEFilePasswordBox
 
         If dlg.ShowDialog Then
-            Dim flag = CreateDensiFileDirectory()
+            Dim IsDirectoryReady = CreateDensiFileDirectory()
             ID = dlg.ID
 
             ' ID 1 is the only admin. Every other ID is a user bound by the owner checks.
@@ -250,7 +250,7 @@ Public Class ElrezoElectricFile
                 IsUserLevel = ENM_USER_LEVEL.User
             End If
 
-            Return flag
+            Return IsDirectoryReady
         End If
 
         Return False
@@ -1336,11 +1336,11 @@ Public Class ElrezoElectricFile
         If m_files IsNot Nothing AndAlso Not String.IsNullOrEmpty(fileName) Then
             ' The search name has no leading ID and no extension, and Like wraps it in * on both
             ' ends. A stored file of any owner therefore matches as a substring.
-            Dim ss = From f As String In m_files
+            Dim matchedFiles = From f As String In m_files
                      Where f Like String.Format("*{0}*", fileName)
 
             ' If several files match, the last one in m_files wins.
-            For Each f As String In ss
+            For Each f As String In matchedFiles
                 FullfileName = IO.Path.GetFileName(f)
             Next
         End If

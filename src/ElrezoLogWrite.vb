@@ -11,7 +11,7 @@ Public Class ElrezoLogWrite
                                 , ByVal DenNo As Integer) As Boolean
         Dim sb As New StringBuilder
         Dim strSql As String
-        Dim strDT As Date
+        Dim datNow As Date
         Dim strMachikName As String
 
         '------------------------------------------
@@ -24,7 +24,7 @@ Public Class ElrezoLogWrite
         End If
 
         '現在時刻取得
-        strDT = Now
+        datNow = Now
 
         'コンピュータ名取得
         strMachikName = Environment.MachineName.ToUpper
@@ -43,7 +43,7 @@ Public Class ElrezoLogWrite
                     ',伝票No
                     .AppendLine(String.Format(", {0} ", DenNo))
                     ',登録入力日時
-                    .AppendLine(String.Format(", '{0}' ", strDT))
+                    .AppendLine(String.Format(", '{0}' ", datNow))
                     '登録入力端末
                     .AppendLine(String.Format(", '{0}' ", strMachikName))
                     ',修正入力日時
@@ -58,7 +58,7 @@ Public Class ElrezoLogWrite
                     .AppendLine("KF710 ")
                     .AppendLine("SET ")
                     '修正入力日時
-                    .AppendLine(String.Format("  修正入力日時 = '{0}' ", strDT))
+                    .AppendLine(String.Format("  修正入力日時 = '{0}' ", datNow))
                     '修正入力端末
                     .AppendLine(String.Format(", 修正入力端末 = '{0}' ", strMachikName))
                     .AppendLine("WHERE ")
@@ -89,7 +89,7 @@ Public Class ElrezoLogWrite
                     '登録入力端末
                     .AppendLine(", '' ")
                     ',修正入力日時
-                    .AppendLine(String.Format(", '{0}' ", strDT))
+                    .AppendLine(String.Format(", '{0}' ", datNow))
                     ',修正入力端末
                     .AppendLine(String.Format(", '{0}') ", strMachikName))
                 End With
