@@ -607,13 +607,13 @@ Public Class ElrezoCmnFunc
         Select Case SyoriMonth
           Case 1 To 12
             strRet = String.Format("当期：{0}", MakeStr(intYM))
-          Case 13
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan1
             ' Closing periods have no calendar month, so the fiscal year from KF02 is shown with
             ' the closing label instead.
             strRet = MakeKiStr("決算１")
-          Case 14
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan2
             strRet = MakeKiStr("決算２")
-          Case 15
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan3
             strRet = MakeKiStr("決算３")
           Case 16 To 19
             strRet = String.Format("翌期：{0}", MakeStr(intYM))
@@ -622,11 +622,11 @@ Public Class ElrezoCmnFunc
         Select Case SyoriMonth
           Case 1 To 12
             strRet = MakeStr(intYM)
-          Case 13
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan1
             strRet = MakeKiStr("決算１")
-          Case 14
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan2
             strRet = MakeKiStr("決算２")
-          Case 15
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan3
             strRet = MakeKiStr("決算３")
           Case 16 To 19
             strRet = MakeStr(intYM)
@@ -638,13 +638,13 @@ Public Class ElrezoCmnFunc
         Select Case SyoriMonth
           Case 1 To 12
             strRet = MakeStr(intYM)
-          Case 13
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan1
             ' In the day modes a closing period still has a date, so the label is appended after
             ' it.
             strRet = String.Format("{0}　決算１", MakeStr(intYM))
-          Case 14
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan2
             strRet = String.Format("{0}　決算２", MakeStr(intYM))
-          Case 15
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan3
             strRet = String.Format("{0}　決算３", MakeStr(intYM))
           Case 16 To 19
             strRet = MakeStr(intYM)
@@ -653,11 +653,11 @@ Public Class ElrezoCmnFunc
         Select Case SyoriMonth
           Case 1 To 12
             strRet = MakeStr(intYM)
-          Case 13
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan1
             strRet = "決算１"
-          Case 14
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan2
             strRet = "決算２"
-          Case 15
+          Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan3
             strRet = "決算３"
           Case 16 To 19
             strRet = MakeStr(intYM)

@@ -1200,11 +1200,11 @@ Public Class ElrezoElectricFile
         ' 月数 13, 14 and 15 map to 1, 2 and 3 in the name. Every other value, including 0 from an
         ' empty cell, becomes 0. For example, 月数 14 gives a leading "2".
         Select Case Tsukisuu
-            Case 13
+            Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan1
                 tukisuu = 1
-            Case 14
+            Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan2
                 tukisuu = 2
-            Case 15
+            Case ElrezoDefinition.ENM_KESSAN_MONTH.Kessan3
                 tukisuu = 3
             Case Else
                 tukisuu = 0
