@@ -661,7 +661,7 @@ Public Class CheckNyukin
             Using mobjKC As New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringKei)
                 ' Only the control row with ID 1 is read. If there is no row, the error is shown
                 ' here and False is returned.
-                strSql = "SELECT * FROM KF30 WHERE ID=" & 1
+                strSql = "SELECT * FROM KF30 WHERE ID=" & CkrCmn.KrsEnm.KRS.ZEICTLID
                 m_dtbKF30 = mobjKC.GetTableSchema(strSql, True)
                 If m_dtbKF30.Rows.Count = 0 Then
                     Throw New Exception("消費税コントロール[KF30]が読み込めません。")
@@ -689,7 +689,7 @@ Public Class CheckNyukin
             Using mobjKC As New COMLIBRARY.DataConnection(ELREZOConnectionInfo.ConnectionStringKei)
                 ' Only the control row with ID 1 is read. If there is no row, the error is shown
                 ' here and False is returned.
-                strSql = "SELECT * FROM KF02 WHERE ID=" & 1
+                strSql = "SELECT * FROM KF02 WHERE ID=" & ElrezoDefinition.KEIRI_CTLID
                 m_dtbKF02 = mobjKC.GetTableSchema(strSql, True)
                 If m_dtbKF02.Rows.Count = 0 Then
                     Throw New Exception("経理コントロール[KF02]が読み込めません。")

@@ -75,7 +75,7 @@ Public Class CkrInit
         ' A SqlException, such as a missing CF000 table, is ignored and keeps the default. Other
         ' exceptions propagate to the shared constructor.
         Try
-            strSQL = String.Format("SELECT * FROM CF000 WHERE ID={0}", 1)
+            strSQL = String.Format("SELECT * FROM CF000 WHERE ID={0}", CInt(ENM_KRS_OTHER.NengoID))
             ElrezoEmsInfo.CF000 = objDataCon.GetDataTable(strSQL)
 
             If Not ElrezoEmsInfo.CF000 Is Nothing Then

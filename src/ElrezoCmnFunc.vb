@@ -342,11 +342,11 @@ Public Class ElrezoCmnFunc
     If GenzaiShoriMonth = True Then
       Select Case CtrlMode
         Case ElrezoDefinition.ENM_SHORIYM_CTRLMODE.Yotei
-          strSql = String.Format("SELECT 予定原価月数 FROM KF02 WHERE ID={0}", 1)
+          strSql = String.Format("SELECT 予定原価月数 FROM KF02 WHERE ID={0}", ElrezoDefinition.KEIRI_CTLID)
         Case Else
           ' The column name is built from the numeric value of CtrlMode, so value 3 reads
           ' 現在月数システム3. Yotei reads 予定原価月数 instead.
-          strSql = String.Format("SELECT 現在月数システム{0} FROM KF02 WHERE ID={1}", CInt(CtrlMode), 1)
+          strSql = String.Format("SELECT 現在月数システム{0} FROM KF02 WHERE ID={1}", CInt(CtrlMode), ElrezoDefinition.KEIRI_CTLID)
       End Select
 
       intMonthNo = ElrezoFunc.CnvCInt(conDB.ExecuteScaler(strSql), 0)
@@ -568,7 +568,7 @@ Public Class ElrezoCmnFunc
       Function(Kessan As String) As String
         Dim strWk As String = String.Empty
         Dim intRet As Integer
-        strSql = String.Format("SELECT 経理現在年度 FROM KF02 WHERE ID={0}", 1)
+        strSql = String.Format("SELECT 経理現在年度 FROM KF02 WHERE ID={0}", ElrezoDefinition.KEIRI_CTLID)
         intRet = ElrezoFunc.CnvCInt(conKei.ExecuteScaler(strSql), 0)
         Select Case ElrezoEmsInfo.NengoKbn
           Case ElrezoDefinition.ENM_YEAR_DSP.Gengou
@@ -828,7 +828,7 @@ Public Class ElrezoCmnFunc
     Dim conCom As New DataConnection(ELREZOConnectionInfo.ConnectionStringCom)
 
     '管理日付のモードを取得
-    Dim strSql As String = String.Format("SELECT * FROM CF000 WHERE ID={0}", 1)
+    Dim strSql As String = String.Format("SELECT * FROM CF000 WHERE ID={0}", CInt(ElrezoDefinition.ENM_KRS_OTHER.NengoID))
     Dim dt As DataTable = conCom.GetDataTable(strSql)
     Dim ymdMode As ElrezoDefinition.ENM_YEAR_DSP
     For Each dr As DataRow In dt.Rows

@@ -78,7 +78,7 @@ Partial Public Class KoujiCodeCheck
         Try
             ' Only the row with ID 1 is read. The fiscal-year start and the company name are taken
             ' from it.
-            Dim strSQL As String = String.Format("SELECT * FROM KF02 WHERE ID={0}", 1)
+            Dim strSQL As String = String.Format("SELECT * FROM KF02 WHERE ID={0}", KEIRI_CTLID)
             FiscalYearTable = AccountingConnection.GetDataTable(strSQL)
 
             Return FiscalYearTable.Rows.Count > 0
