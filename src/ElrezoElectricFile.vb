@@ -1337,7 +1337,7 @@ Public Class ElrezoElectricFile
             ' The search name has no leading ID and no extension, and Like wraps it in * on both
             ' ends. A stored file of any owner therefore matches as a substring.
             Dim matchedFiles = From f As String In m_files
-                     Where f Like String.Format("*{0}*", fileName)
+                               Where f Like String.Format("*{0}*", fileName)
 
             ' If several files match, the last one in m_files wins.
             For Each f As String In matchedFiles
